@@ -1,0 +1,64 @@
+Partial Class MainUI
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuWorkspaceConvertToLabel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWorkspaceConvertToInputTextbox As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWorkspaceConvertToRequiredTextbox As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWorkspaceConvertToResultTextbox As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPopupPasteSpecial As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPopupSepSpecial As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuPopupConvertTo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuEditPasteSpecialSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuEditPasteSpecialSelect As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnEditPasteSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnEditPasteSelect As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWorkspaceSetRunMode As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWorkspaceSetDesignMode As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWorkspaceSep6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuViewShowHide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewShowHideEditor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewShowHideWorkspace As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewShowHideOutput As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewShowHideConsole As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewSelect As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewSelectEditor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewSelectWorkspace As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewSelectOutput As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewSelectConsole As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFormatSet3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFormatReadOnly As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsLockUnlock As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuToolsUnits As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsUnitsUSEnglish As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsUnitsMetric As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents pnlUI As System.Windows.Forms.Panel
+    Friend WithEvents tabUI As System.Windows.Forms.TabControl
+    Friend WithEvents tabEditor As System.Windows.Forms.TabPage
+    Friend WithEvents tabWorkspace As System.Windows.Forms.TabPage
+    Friend WithEvents spltWorkspace As System.Windows.Forms.SplitContainer
+    Friend WithEvents pnlPropertyGrid As System.Windows.Forms.Panel
+    Friend WithEvents lnkSheetDesign As System.Windows.Forms.LinkLabel
+    Friend WithEvents lnkSheetRun As System.Windows.Forms.LinkLabel
+    Friend WithEvents ppgWorkspace As System.Windows.Forms.PropertyGrid
+    Friend WithEvents pnlControl As System.Windows.Forms.Panel
+    Friend WithEvents lblHidePropertiesPane As System.Windows.Forms.Label
+    Friend WithEvents lblCurrentObjects As System.Windows.Forms.Label
+    Friend WithEvents lnkCells As System.Windows.Forms.LinkLabel
+    Friend WithEvents txtObjectName As System.Windows.Forms.TextBox
+    Friend WithEvents lnkRows As System.Windows.Forms.LinkLabel
+    Friend WithEvents lnkCols As System.Windows.Forms.LinkLabel
+    Friend WithEvents lnkSheet As System.Windows.Forms.LinkLabel
+    Friend WithEvents tabOutput As System.Windows.Forms.TabPage
+    Friend WithEvents tabConsole As System.Windows.Forms.TabPage
+    Friend WithEvents mnuEditFindReplace As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnFindReplace As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRunDefaultTab As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRunSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRunDefaultTabEditor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRunDefaultTabWorkspace As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRunDefaultTabOutput As System.Windows.Forms.ToolStripMenuItem
+
+End Class
