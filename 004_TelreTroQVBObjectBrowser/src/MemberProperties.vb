@@ -568,7 +568,7 @@ Friend Class MemberProperties
            MemberItemType = MemberItemType.IsProperty Or
            MemberItemType = MemberItemType.IsEvent Then
             'implemented by is only valid for a method, property or event
-            For Each InterfaceType As Type In MemberInfo.DeclaringType.GetInterfaces()
+            For Each InterfaceType As Type In If(MemberInfo.DeclaringType.IsInterface, Type.EmptyTypes, MemberInfo.DeclaringType.GetInterfaces())
                 ' TargetMethods and InterfaceMethods are parallel arrays, so the same index
                 ' pairs the implementing method with the interface method it implements.
                 Dim TargetMethodInfos() As MethodInfo = MemberInfo.DeclaringType.GetInterfaceMap(InterfaceType).TargetMethods

@@ -17,5 +17,30 @@ Public Enum SafetyMarkType
 
     ''' <summary>Safe for the full .NET code platform.</summary>
     Unsafe = &H3
+
+    ''' <summary>Further marks the tree uses; the browser treats them as Neutral.</summary>
+    Unknown = &H10
+    Hidden = &H11
+    Security = &H12
+    ErrorSafeMark = &H13
+    Ultra = &H14
+    Standard = &H15
+    FullInheritance = &H16
+    SafeForInitializing = &H17
+    SafeComparisonFunctions = &H18
+    PartiallySafe = &H19
+    Relaxed = &H1A
+    Provisional = &H1B
+    ClientSafe = &H1C
+    UnsafeForScripting = &H1D
+    Serializable = &H1E
+    Safe_for_Initialization = &H1F
+    SafeWithCaution = &H20
+    Reading = &H21
+    ProjectCreator = &H22
+    LockedDown = &H23
+    KeySafeMark = &H24
+    DesignTimeOnly = &H25
+    Caution = &H26
 End Enum
 End Namespace

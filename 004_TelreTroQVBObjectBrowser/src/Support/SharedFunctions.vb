@@ -268,14 +268,15 @@ Namespace Support
 
         ''' <summary>
         ''' The choice between FullName and Name tests the original type, not the element type. A
-        ''' generic parameter such as T has no FullName, so its Name is used.
+        ''' generic parameter such as T has no FullName, so its Name is used, also inside a T() that
+        ''' has a FullName.
         ''' </summary>
         Friend Shared Function GetBaseDataType(ByVal type As Type, ByVal isLongForm As Boolean) As String
             Dim DataType As String = ""
             Dim BaseType As Type = GetBaseType(type)
 
             If type.FullName IsNot Nothing AndAlso type.FullName <> "" Then
-                DataType = BaseType.FullName
+                DataType = If(BaseType.FullName, BaseType.Name)
             Else
                 DataType = BaseType.Name
             End If
