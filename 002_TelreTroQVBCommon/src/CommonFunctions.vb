@@ -1368,6 +1368,12 @@ Public NotInheritable Class CommonFunctions
 
     <Global.System.ComponentModel.Description("Displays a basic message form. (Use of QVB.Ui.UITools is preferred.)")> _
     Public Shared Function MessageBox2(ByVal title As String, ByVal prompt As String, _
+                                       ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon) As DialogResult
+        Return MessageBox2(title, prompt, buttons, MessageBoxDefaultButton.Button1, icon, "", "")
+    End Function
+
+    <Global.System.ComponentModel.Description("Displays a basic message form. (Use of QVB.Ui.UITools is preferred.)")> _
+    Public Shared Function MessageBox2(ByVal title As String, ByVal prompt As String, _
                                        ByVal buttons As MessageBoxButtons, ByVal icon As MessageBoxIcon, _
                                        ByVal preText As String, ByVal postText As String) As DialogResult
         Return MessageBox2(title, prompt, buttons, MessageBoxDefaultButton.Button1, icon, preText, postText)

@@ -117,7 +117,7 @@ Namespace Settings
             Return Tmp
         End Function
 
-        Public Function CopyIMe() As ISettings Implements ISettings.CopyMe
+        Public Function CopyIMe() As ISettings Implements ISettings.CopyIMe
             Dim ME2 As CompilerSettings = CommonFunctions.Clone(Me)
             Return ME2
         End Function
@@ -133,7 +133,7 @@ Namespace Settings
 
 #Region " Save and Restore "
 
-        Public Sub Read()
+        Public Sub Read() Implements ISettings.Read
             With My.Settings
                 ' CType does not check the stored number, so a value outside the enum is kept as
                 ' is.
@@ -147,7 +147,7 @@ Namespace Settings
             End With
         End Sub
 
-        Public Sub Save()
+        Public Sub Save() Implements ISettings.Save
             With My.Settings
                 ' Enums are stored as Integer, so their numbers must stay the same for Read to
                 ' restore saved values.
@@ -161,7 +161,7 @@ Namespace Settings
             End With
         End Sub
 
-        Public Sub Reset()
+        Public Sub Reset() Implements ISettings.Reset
             ' Defaults are looked up by property name as a string, so renaming a property means
             ' changing the name here too.
             CompilerType = CType(CommonFunctions.GetPropertyDefault(Me, "CompilerType"), QVBCompilerType)
@@ -178,11 +178,11 @@ Namespace Settings
 
 #Region " Interface "
 
-        Public Function GetCategory(ByVal propertyName As String) As String
+        Public Function GetCategory(ByVal propertyName As String) As String Implements ISettings.GetCategory
             Return CType(Me, ISettings).GetAttributes(propertyName).Category
         End Function
 
-        Public Function GetDisplayName(ByVal propertyName As String) As String
+        Public Function GetDisplayName(ByVal propertyName As String) As String Implements ISettings.GetDisplayName
             Return CType(Me, ISettings).GetAttributes(propertyName).DisplayName
         End Function
 

@@ -227,7 +227,7 @@ Namespace Settings
         ''' </summary>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Function ShowUI(ByVal appTitle As String, ByVal icon As Drawing.Icon, ByVal fileInfo As DataFileInfo) As Boolean Implements ISettings.ShowUI
+        Public Function ShowUI(ByVal appTitle As String, ByVal icon As Drawing.Icon, ByVal fileInfo As DataFileInfo) As Boolean
             Dim ReturnALetter As Boolean
 
             'Clone this settings instance

@@ -27,7 +27,7 @@ Public NotInheritable Class UnitsManagerSettings
     <Browsable(False)> _
     Public Property SaveUnitsItems() As Boolean = False
 
-    Public Sub Read()
+    Public Sub Read() Implements ISettings.Read
         With My.Settings
             AutoRound = .UMAutoRound
             UnitsItemArray = .UMUnitsItemArray
@@ -40,7 +40,7 @@ Public NotInheritable Class UnitsManagerSettings
         End With
     End Sub
 
-    Public Sub Save()
+    Public Sub Save() Implements ISettings.Save
         With My.Settings
             ' Syncs the stored count with the actual list length before handing the array to
             ' My.Settings.
@@ -50,7 +50,7 @@ Public NotInheritable Class UnitsManagerSettings
         End With
     End Sub
 
-    Public Sub Reset()
+    Public Sub Reset() Implements ISettings.Reset
         UnitsItemArray = New UnitsItemArray
         UnitsItemArray.SetDefault()
         AutoRound = True

@@ -75,7 +75,7 @@ Public NotInheritable Class WorkspaceSettings
     <[ReadOnly](True)> _
     Public Property ButtonStyle As SheetCellStyle
 
-    Public Sub Read()
+    Public Sub Read() Implements ISettings.Read
         With My.Settings
             ' A fresh read counts as unmodified.
             WorkspaceSettingsDirty = False
@@ -148,7 +148,7 @@ Public NotInheritable Class WorkspaceSettings
         End With
     End Sub
 
-    Public Sub Reset()
+    Public Sub Reset() Implements ISettings.Reset
         With My.Settings
             WorkspaceSettingsDirty = False
             ' The property names are passed as strings, so renaming a property means updating the
@@ -180,7 +180,7 @@ Public NotInheritable Class WorkspaceSettings
         End With
     End Sub
 
-    Public Sub Save()
+    Public Sub Save() Implements ISettings.Save
         ' Values are only assigned to My.Settings here. WorkspaceSettingsDirty is left unchanged.
         With My.Settings
             .SheetApplicationUnits = ApplicationUnits

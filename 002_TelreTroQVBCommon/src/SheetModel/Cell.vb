@@ -420,7 +420,7 @@ Namespace SheetModel
                             If value <> "" AndAlso Me.DropDownItems.Count = 0 Then
                                 DropDownItems.Add(value)
                             ElseIf value <> "" AndAlso Me.DropDownItems.Contains(value) = False Then
-                                Throw New Support.SheetException(My.Resources.ErrorValueMustBeInDropdownCollection)
+                                Throw New SheetException(My.Resources.ErrorValueMustBeInDropdownCollection)
                             End If
                         End If
 

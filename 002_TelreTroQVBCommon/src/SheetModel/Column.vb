@@ -30,7 +30,7 @@ Namespace SheetModel
         Private Const DEF_VISIBLE As Boolean = True
         Private Const DEF_FROZEN As Boolean = False
         Private Const DEF_ALIGNMENT As TextAlignmentType = TextAlignmentType.UseDefault
-        Private Const DEF_ALIGNMENTTEXT As String = "Default"
+        Private Const DEF_ALIGNMENTTEXT As String = "UseDefault"
         Private Const DEF_AUTOSIZE As TriState = TriState.UseDefault
 
 #End Region

@@ -32,7 +32,7 @@ Namespace SheetModel
         Private Const DEF_VISIBLE As Boolean = True
         Private Const DEF_FROZEN As Boolean = False
         Private Const DEF_ALIGNMENT As TextAlignmentType = TextAlignmentType.UseDefault
-        Private Const DEF_ALIGNMENTTEXT As String = "Default"
+        Private Const DEF_ALIGNMENTTEXT As String = "UseDefault"
 
 #End Region
 

@@ -277,7 +277,7 @@ Namespace SheetModel
         End Sub
 
         <TelreTro.QVB.ObjectBrowser.BrowserAttributes.SafetyMarkAttribute(TelreTro.QVB.ObjectBrowser.BrowserAttributes.SafetyMarkType.Safe)> _
-        <Security.Permissions.SecurityPermission(Security.Permissions.SecurityAction.Demand, _
+        <Global.System.Security.Permissions.SecurityPermission(Global.System.Security.Permissions.SecurityAction.Demand, _
                                                  SerializationFormatter:=True)> _
         Public Overrides Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
             ' Serialization is left to Dictionary. The attribute demands formatter permission from

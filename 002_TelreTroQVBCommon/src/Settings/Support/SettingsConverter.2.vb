@@ -11,7 +11,7 @@ Namespace Settings.Support
 ''' </summary>
 <ComVisible(False)> _
 <SafetyMarkAttribute(SafetyMarkType.SafeForInitializing)> _
-Public NotInheritable Class SettingsConverter
+Partial Public NotInheritable Class SettingsConverter
     Inherits ExpandableObjectConverter
 
     Public Overrides Function GetProperties( _

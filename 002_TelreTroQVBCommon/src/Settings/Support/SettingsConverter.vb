@@ -5,7 +5,7 @@ Namespace Settings.Support
 ''' <summary>
 ''' Shows "(none)" as the row text in a property grid while keeping the settings expandable.
 ''' </summary>
-Public Class SettingsConverter
+Partial Public Class SettingsConverter
     Inherits ExpandableObjectConverter
           
      Public Overloads Overrides Function ConvertTo(ByVal context As ITypeDescriptorContext, ByVal culture As System.Globalization.CultureInfo, ByVal value As Object, ByVal destType As Type) As Object

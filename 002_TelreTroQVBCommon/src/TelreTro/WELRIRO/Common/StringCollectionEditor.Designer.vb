@@ -1,5 +1,5 @@
 Imports TelreTro.QVB.Common
-Namespace Global.TelreTro.WELRIRO.Common
+
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class StringCollectionEditor
     Inherits System.Windows.Forms.Form
@@ -80,4 +80,4 @@ Partial Class StringCollectionEditor
     Friend WithEvents cmdCancel As System.Windows.Forms.Button
     Friend WithEvents cmdOK As System.Windows.Forms.Button
 End Class
-End Namespace
+

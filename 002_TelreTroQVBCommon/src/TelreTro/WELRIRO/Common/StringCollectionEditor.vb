@@ -1,6 +1,6 @@
 Imports TelreTro.QVB.Common
-Namespace Global.TelreTro.WELRIRO.Common
-<TelreTro.WELRIRO.ObjectBrowser.BrowserAttributes.SafetyMark(TelreTro.WELRIRO.ObjectBrowser.BrowserAttributes.SafetyMarkType.NotSet)> _
+
+<TelreTro.QVB.ObjectBrowser.BrowserAttributes.SafetyMark(TelreTro.QVB.ObjectBrowser.BrowserAttributes.SafetyMarkType.NotSet)> _
 Public Class StringCollectionEditor
     ''' <summary>
     ''' Stays False unless OK succeeds, so closing with Cancel, Escape or the title bar returns
@@ -81,4 +81,4 @@ Public Class StringCollectionEditor
     End Sub
 
 End Class
-End Namespace
+
