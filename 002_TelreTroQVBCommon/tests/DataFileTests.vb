@@ -76,7 +76,7 @@ Public Class DataFileTests
 
   <Fact>
   Public Sub ChangedFileIsRefusedByTheTamperCheck()
-    Dim fileName As String = TempFile(".dat")
+    Dim fileName As String = TempFile(CommonResources.ExtensionQVBX)
     SaveProject(fileName, New SignatureSettings)
     File.WriteAllText(fileName, File.ReadAllText(fileName).Replace("12.5", "99.5"))
 

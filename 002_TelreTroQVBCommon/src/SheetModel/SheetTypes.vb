@@ -87,6 +87,7 @@ Namespace SheetModel
     Button
     Custom
     AllStyles
+    Message
   End Enum
 
   Public Enum SheetCellType
@@ -96,6 +97,7 @@ Namespace SheetModel
     DropDown
     Hyperlink
     Picture
+    Label
   End Enum
 
   Public Enum StopOnType
