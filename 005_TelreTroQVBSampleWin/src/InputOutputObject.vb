@@ -142,13 +142,13 @@ Public Class InputOutputObject
 #End Region
 
     ''' <summary>
-    ''' Experimental gets Basic-style lines (&amp; concatenation, Int(Rnd())); every other type gets
+    ''' VB gets Basic-style lines (&amp; concatenation, Int(Rnd())); every other type gets
     ''' C-style lines with call parentheses. Each line starts with SuggestedName, so renaming it
     ''' changes every sample.
     ''' </summary>
     Public Function SampleEntries(ByVal compilerType As QVBCompilerType) As Collection(Of String) Implements IQVBObject.SampleEntries
         Select Case compilerType
-            Case QVBCompilerType.Experimental
+            Case QVBCompilerType.VB
                 Dim aryText As New Collection(Of String)
                 aryText.Add(MyClass.SuggestedName & ".Text1 = ""Hello World!""")
                 aryText.Add(MyClass.SuggestedName & ".Text2 = " & MyClass.SuggestedName & ".Text2 & ""_Again""")
@@ -190,7 +190,7 @@ Public Class InputOutputObject
     End Function
 
 #Region "Helper Functions"
-    Public Function HasRequiredAssemblies() As Boolean
+    Public Function HasRequiredAssemblies() As Boolean Implements IQVBObject.HasRequiredAssemblies
         ' RequiredAssemblies builds a new list on each call, so this builds it twice. It always
         ' returns True here.
         If MyClass.RequiredAssemblies IsNot Nothing AndAlso MyClass.RequiredAssemblies.Count > 0 Then
@@ -199,7 +199,7 @@ Public Class InputOutputObject
             Return False
         End If
     End Function
-    Public Function HasSampleEntries(ByVal compilerType As QVBCompilerType) As Boolean
+    Public Function HasSampleEntries(ByVal compilerType As QVBCompilerType) As Boolean Implements IQVBObject.HasSampleEntries
         ' SampleEntries builds the list twice per call; both branches return six lines, so the
         ' result is always True.
         If MyClass.SampleEntries(compilerType) IsNot Nothing AndAlso MyClass.SampleEntries(compilerType).Count > 0 Then
@@ -208,7 +208,7 @@ Public Class InputOutputObject
             Return False
         End If
     End Function
-    Public Function HasSuggestedImports() As Boolean
+    Public Function HasSuggestedImports() As Boolean Implements IQVBObject.HasSuggestedImports
         If MyClass.SuggestedImports IsNot Nothing AndAlso MyClass.SuggestedImports.Count > 0 Then
             Return True
         Else

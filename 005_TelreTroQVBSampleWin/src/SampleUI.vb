@@ -343,7 +343,7 @@ Public Class SampleUI
                 Dim UIObjects As DatFileUIObjects = QVB.UI.UIManager.CreateUIObjects(ProjectSettings, WorkspaceSettings, Nothing)
 
                 Dim DataFile As DataFile = QVBManager.CreateDataFile(txtFile.Text.Trim, txtCode.Text.Trim, CompilerSettings, New SignatureSettings, QVBHelper.GetReferences, UIObjects)
-                DataFile = UIManager.ShowUISupportTool(QVB.UI.InitialCodeType.CodeText, QVBHelper.Objects, DataFile, UISettings, SupportToolSettings)
+                DataFile = UIManager.ShowUISupportTool(QVB.UI.InitialCodeType.FromDataFile, QVBHelper.Objects, DataFile, UISettings, SupportToolSettings)
 
                 ' A Nothing result leaves the form's code, references and settings untouched.
                 If Not DataFile Is Nothing Then

@@ -33,6 +33,16 @@ Friend Class Console
 
 #End Region
 
+#Region " Constructors "
+
+  Friend Sub New(ByRef Parent As UIManager, ByRef CurrentTabPage As TabPage, ByRef ConsoleRTB As Control)
+    MyBase.New(Parent, CurrentTabPage, ConsoleRTB)
+
+    Me.mConsoleRTB = DirectCast(ConsoleRTB, LinkingRTB)
+  End Sub
+
+#End Region
+
 #Region " Properties "
 
   Friend ReadOnly Property LinkingRTB() As LinkingRTB

@@ -160,9 +160,9 @@ Partial Friend Class MainUI
                 canPaste = True
             End If
             
-            ' The subs list is turned off for Roslyn even when the editor has text. This must
+            ' The subs list is turned off for C# even when the editor has text. This must
             ' come after the text check that turns it on.
-            If mUIManager.CommonSettings.CompilerSettings.CompilerType = Common.Settings.QVBCompilerType.Roslyn Then
+            If mUIManager.CommonSettings.CompilerSettings.CompilerType = Common.Settings.QVBCompilerType.CSharp Then
                 canSubsList = False
                 canSubs = False
             End If
@@ -421,7 +421,7 @@ Partial Friend Class MainUI
             Dim isReadOnly As Boolean = mUIManager.Editor.CodeRTB.ReadOnly
             
             If Not isReadOnly Then
-                If mUIManager.CommonSettings.CompilerSettings.CompilerType = Common.Settings.QVBCompilerType.CodeDom Then
+                If mUIManager.CommonSettings.CompilerSettings.CompilerType = Common.Settings.QVBCompilerType.VB Then
                     canReadOnly = Not mUIManager.SupportToolOptions.DisableCodeFormatting
                     canComment = True
                 End If
@@ -447,7 +447,7 @@ Partial Friend Class MainUI
                 'If formatting is disabled for anything other than the Editor, this could need to be changed
                 If Not canReadOnly Then
                     ' This changes the setting itself, not just the menu state. When the
-                    ' editor is writable but the compiler is not CodeDom, or code formatting
+                    ' editor is writable but the compiler is not VB, or code formatting
                     ' is disabled, auto-format is switched off in UISettings, and that value
                     ' is later pushed into the editor.
                     mUIManager.UISettings.AutoFormatEnabled = False

@@ -241,13 +241,13 @@ Partial Friend Class MainUI
             Case mnuWorkspaceSelectCellTypeLabel.Name
                 ' Labels, inputs, required fields, results and custom cells are all Textbox
                 ' cells. The style argument narrows the selection to one kind of textbox.
-                DoSelectWorkspaceCellType(SheetCellType.Textbox, SheetCellStyleType.FormLabel)
+                DoSelectWorkspaceCellType(SheetCellType.Textbox, SheetCellStyleType.Label)
             Case mnuWorkspaceSelectCellTypeInput.Name
-                DoSelectWorkspaceCellType(SheetCellType.Textbox, SheetCellStyleType.FormInput)
+                DoSelectWorkspaceCellType(SheetCellType.Textbox, SheetCellStyleType.Input)
             Case mnuWorkspaceSelectCellTypeRequired.Name
-                DoSelectWorkspaceCellType(SheetCellType.Textbox, SheetCellStyleType.FormRequired)
+                DoSelectWorkspaceCellType(SheetCellType.Textbox, SheetCellStyleType.RequiredInput)
             Case mnuWorkspaceSelectCellTypeResult.Name
-                DoSelectWorkspaceCellType(SheetCellType.Textbox, SheetCellStyleType.FormResult)
+                DoSelectWorkspaceCellType(SheetCellType.Textbox, SheetCellStyleType.Result)
             Case mnuWorkspaceSelectCellTypeCustom.Name
                 DoSelectWorkspaceCellType(SheetCellType.Textbox, SheetCellStyleType.Custom)
 
@@ -265,13 +265,13 @@ Partial Friend Class MainUI
                 DoWorkspaceConvertTo(SheetCellStyleType.Picture)
 
             Case mnuWorkspaceConvertToLabel.Name
-                DoWorkspaceConvertTo(SheetCellStyleType.FormLabel)
+                DoWorkspaceConvertTo(SheetCellStyleType.Label)
             Case mnuWorkspaceConvertToInputTextbox.Name
-                DoWorkspaceConvertTo(SheetCellStyleType.FormInput)
+                DoWorkspaceConvertTo(SheetCellStyleType.Input)
             Case mnuWorkspaceConvertToRequiredTextbox.Name
-                DoWorkspaceConvertTo(SheetCellStyleType.FormRequired)
+                DoWorkspaceConvertTo(SheetCellStyleType.RequiredInput)
             Case mnuWorkspaceConvertToResultTextbox.Name
-                DoWorkspaceConvertTo(SheetCellStyleType.FormResult)
+                DoWorkspaceConvertTo(SheetCellStyleType.Result)
 
             Case mnuRunBuild.Name
                 ' Build passes an empty command line. Only Start passes the command line from

@@ -362,10 +362,10 @@ Partial Friend Class MainUI
 
         If Cell IsNot Nothing Then
             Dim dgvc As DataGridViewCell = dgv.Item(e.ColumnIndex, e.RowIndex)
-            If Cell.CellType <> SheetCellType.Image Then
+            If Cell.CellType <> SheetCellType.Picture Then
                 ' Only a value that differs from the formatted text is written back, and it is
                 ' stored trimmed. Writing the formatted display back unchanged does not alter the
-                ' cell. Image cells are never written from the grid.
+                ' cell. Picture cells are never written from the grid.
                 Dim text As String = ObjectText(dgvc.Value)
                 If Cell.FormattedText <> text Then
                     Cell.Text = text.Trim

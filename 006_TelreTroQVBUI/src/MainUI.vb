@@ -68,6 +68,7 @@ Partial Friend Class MainUI
     ''' Like every Boolean field, this starts as False until code sets it.
     ''' </summary>
     Private mUpdatingSubs As Boolean
+    Private mNewTag As String = ""
 
     ''' <summary>
     ''' These hold a single menu item and separator reference. They start as Nothing, so any use

@@ -42,6 +42,16 @@ Public Class Output
 
 #End Region
 
+#Region " Constructors "
+
+  Friend Sub New(ByRef Parent As UIManager, ByRef CurrentTabPage As TabPage, ByRef OutputRTB As Control)
+    MyBase.New(Parent, CurrentTabPage, OutputRTB)
+
+    Me.mOutputRTB = DirectCast(OutputRTB, PrintingRTB)
+  End Sub
+
+#End Region
+
 #Region " Properties "
 
   Friend Overrides ReadOnly Property Name() As String

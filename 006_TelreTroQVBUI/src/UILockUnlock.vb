@@ -110,7 +110,7 @@ Friend Class UILockUnlock
             ' password in the confirmation field.
             txtPassword1.Text = mProjectSettings.UILockPassword
         End If
-        If mParent.Workspace.Sheet.CurrentDesignMode = DesignModeState.Exec Then
+        If mParent.Workspace.Sheet.CurrentDesignMode = DesignModeState.RunMode Then
             chkWorkspaceMode.Checked = True
             chkWorkspaceMode.Enabled = False
             ' Tag True marks a box as fixed; UpdateButtons never re-enables it.
@@ -186,7 +186,7 @@ Friend Class UILockUnlock
             chkPasswordRequired.Enabled = False
             chkPasswordRequired.Checked = True
         End If
-        If mParent.Workspace.Sheet.CurrentDesignMode = DesignModeState.Design Then
+        If mParent.Workspace.Sheet.CurrentDesignMode = DesignModeState.DesignMode Then
             chkWorkspaceMode.Checked = True
             chkWorkspaceMode.Enabled = False
             chkWorkspaceMode.Tag = True

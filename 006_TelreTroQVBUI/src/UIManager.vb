@@ -4,6 +4,7 @@ Imports System.Globalization
 Imports Microsoft.VisualBasic
 Imports TelreTro.QVB.Common
 Imports TelreTro.QVB.Common.CommonTypes
+Imports UIPageType = TelreTro.QVB.Common.CommonTypes.UIPageType
 Imports TelreTro.QVB.Common.FileManager
 Imports TelreTro.QVB.Common.Settings
 Imports TelreTro.QVB.Common.SheetModel
@@ -942,9 +943,9 @@ Public Class UIManager
             End If
 
             Dim matchKey As String = My.Resources.SignedWithFileKeyNot
-            If dataFile.FileInfo.FileKeyType() = SecurityKeyType.Developer Then
+            If dataFile.FileInfo.FileKeyType() = SecurityKeyType.DeveloperKey Then
                 matchKey = My.Resources.SignedWithDeveloperKey
-            ElseIf dataFile.FileInfo.FileKeyType() = SecurityKeyType.Organiztion Then
+            ElseIf dataFile.FileInfo.FileKeyType() = SecurityKeyType.OrganizationKey Then
                 matchKey = My.Resources.SignedWithOrganizationKey
             End If
 
@@ -1377,7 +1378,7 @@ Public Class UIManager
             message = My.Resources.FileDoesNotContainUserKeyButIsSigned
 
             keyText = My.Resources.HasADeveloperKey
-            If fileKeyType = SecurityKeyType.Organiztion Then
+            If fileKeyType = SecurityKeyType.OrganizationKey Then
                 keyText = My.Resources.HasAnOrganizationKey
             End If
 
@@ -1392,11 +1393,11 @@ Public Class UIManager
             cancelText = My.Resources.ButtonDontOpenFile
 
             ' Vary based on key type
-            If fileKeyType = SecurityKeyType.Developer Then
+            If fileKeyType = SecurityKeyType.DeveloperKey Then
                 listH = 225
                 listW = 470
                 buttonSeperator = 140
-            ElseIf fileKeyType = SecurityKeyType.Organiztion Then
+            ElseIf fileKeyType = SecurityKeyType.OrganizationKey Then
                 listH = 350
                 listW = 500
                 buttonSeperator = 140
@@ -1413,11 +1414,11 @@ Public Class UIManager
         If dataFile.FileInfo.Is3DKey() Then
             result = CommonFunctions.CustomImageBox(header2, My.Resources.TelreTroSigned, 0.78, _
                 cancelText, openText, saveText, _
-                CustomMessageBoxButton.Cancel, CustomMessageBoxButton.Cancel, buttonSeperator, position)
+                CustomMessageBoxButton.Button1, CustomMessageBoxButton.Button1, buttonSeperator, position)
         Else
-            result = CommonFunctions.CustomMessageBox(header2, (message & vbCrLf & vbCrLf & header), CustomMessageBoxIcon.Asterisk, _
+            result = CommonFunctions.CustomMessageBox(header2, (message & vbCrLf & vbCrLf & header), CustomMessageBoxIcon.InfoIcon, _
                 cancelText, openText, saveText, _
-                CustomMessageBoxButton.Cancel, CustomMessageBoxButton.Cancel, listW, listH, buttonSeperator, position)
+                CustomMessageBoxButton.Button1, CustomMessageBoxButton.Button1, listW, listH, buttonSeperator, position)
         End If
 
         If result = CustomMessageBoxButton.Button1 Then
@@ -2055,7 +2056,7 @@ Public Class UIManager
                 If Clipboard.ContainsData(My.Resources.QVBWorkspaceCells) Then
 
                     dataIn = CStr(Clipboard.GetData(My.Resources.QVBWorkspaceCells))
-                    Workspace.Command(WorkspaceCommands.PasteCells, dataIn, PasteType)
+                    Workspace.Command(WorkspaceCommands.PasteCellsWorkspace, dataIn, PasteType)
 
                 End If
 
@@ -2066,19 +2067,19 @@ Public Class UIManager
                     PasteType = PasteContentType.WorkspaceClipboard
 
                     Dim sheetData As SheetData = CType(Clipboard.GetData(My.Resources.QVBWorkspaceFormattedTextValues), SheetData)
-                    Workspace.Command(WorkspaceCommands.PasteSheet, sheetData, PasteType)
+                    Workspace.Command(WorkspaceCommands.PasteSheetClipData, sheetData, PasteType)
 
                 ElseIf Clipboard.ContainsText Then
                     PasteType = PasteContentType.ExternalClipboard
                     dataIn = Clipboard.GetText()
-                    Workspace.Command(WorkspaceCommands.PasteText, dataIn, PasteType)
+                    Workspace.Command(WorkspaceCommands.PasteCellsText, dataIn, PasteType)
 
                 End If
         End Select
     End Sub
 
     Friend Sub WorkspaceConvertTo(ByVal cellStyle As SheetCellStyleType)
-        Workspace.Command(WorkspaceCommands.ChangeCellStyle, Workspace.DataGridView.SelectedCells, cellStyle)
+        Workspace.Command(WorkspaceCommands.ConvertTo, Workspace.DataGridView.SelectedCells, cellStyle)
     End Sub
 
 
@@ -2602,7 +2603,7 @@ Public Class UIManager
                 ' Add to UI
                 Console.Text = consoleMessageText
 
-                Workspace.Command(WorkspaceCommands.ApplyErrors, errors)
+                Workspace.Command(WorkspaceCommands.SetErrors, errors)
 
                 ' Show Workspace
                 Workspace.SelectTab()
@@ -2952,7 +2953,7 @@ Public Class UIManager
     End Sub
 
     Friend Sub SelectWorkspaceCellType(ByVal cellType As SheetCellType, ByVal cellStyle As SheetCellStyleType)
-        Workspace.Command(WorkspaceCommands.SelectCellType, cellType, cellStyle)
+        Workspace.Command(WorkspaceCommands.SelectCellTypes, cellType, cellStyle)
     End Sub
 
     Friend Sub ValidateSheet()
@@ -3181,7 +3182,7 @@ Public Class UIManager
     Private Function GetFirstVisibleTab(ByVal CurrentTab As UIPageType) As UIPageType
         With CommonSettings.ProjectSettings
 
-            If .IsTabSetVisible(CurrentTab) Then
+            If .CheckTabsOk(CurrentTab) Then
                 Return CurrentTab
             End If
 
@@ -3468,9 +3469,9 @@ Public Class UIManager
 
         Dim InitialCodeType As InitialCodeType
 
-        InitialCodeType = Common.CommonTypes.InitialCodeType.DefaultNew
+        InitialCodeType = Global.TelreTro.QVB.UI.InitialCodeType.DefaultNew
         If filePath.Trim() <> "" Then
-            InitialCodeType = Common.CommonTypes.InitialCodeType.LoadFile
+            InitialCodeType = Global.TelreTro.QVB.UI.InitialCodeType.LoadFile
         End If
 
         If launchCode = My.Resources.LaunchCodePrefix & Now.ToShortDateString() _

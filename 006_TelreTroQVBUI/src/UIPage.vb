@@ -71,11 +71,11 @@ Public MustInherit Class UIPage
     End Get
   End Property
   ''' <summary>
-  ''' DataGrid pages get Nothing here, and Print, Import and Export pass that Nothing on.
+  ''' Workspace (grid) pages get Nothing here, and Print, Import and Export pass that Nothing on.
   ''' </summary>
   Friend ReadOnly Property RichTextBox() As RichTextBox
     Get
-      If Me.UIPageType <> UIPageType.DataGrid Then
+      If Me.UIPageType <> UIPageType.Workspace Then
         Return CType(_Control, RichTextBox)
       Else
         Return Nothing
@@ -84,7 +84,7 @@ Public MustInherit Class UIPage
   End Property
   Friend ReadOnly Property DataGridView() As Controls.DataGridView2
     Get
-      If Me.UIPageType = UIPageType.DataGrid Then
+      If Me.UIPageType = UIPageType.Workspace Then
         Return CType(_Control, Controls.DataGridView2)
       Else
         Return Nothing
@@ -177,9 +177,9 @@ Public MustInherit Class UIPage
     Dim NewControl As Controls.DataGridView2
     Dim Obj As Object
 
-    ' Handle the DataGrid
+    ' Handle the Workspace grid
 
-    If Me.UIPageType = UIPageType.DataGrid Then
+    If Me.UIPageType = UIPageType.Workspace Then
       Using NewRTB As New Controls.PrintingRTB()
         ' The grid reaches the temporary RTB as a bitmap pasted through the clipboard. The
         ' earlier clipboard contents are saved first and put back after the paste.

@@ -641,14 +641,14 @@ Public NotInheritable Class UISettings
     End Function
 
     <SafetyMark(SafetyMarkType.Safe)> _
-    Public Function GetCategory(ByVal propertyName As String) As String
+    Public Function GetCategory(ByVal propertyName As String) As String Implements ISettings.GetCategory
         ' GetAttributes1 is Private and reachable only through ISettings, which is why the
         ' cast is needed.
         Return CType(Me, ISettings).GetAttributes(propertyName).Category
     End Function
 
     <SafetyMark(SafetyMarkType.Safe)> _
-    Public Function GetDisplayName(ByVal propertyName As String) As String
+    Public Function GetDisplayName(ByVal propertyName As String) As String Implements ISettings.GetDisplayName
         Return CType(Me, ISettings).GetAttributes(propertyName).DisplayName
     End Function
 

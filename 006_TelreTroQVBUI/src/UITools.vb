@@ -455,10 +455,10 @@ Public Class UITools
     <SafetyMark(SafetyMarkType.Standard)>
     Public Function SampleEntries(compilerType As Common.Settings.QVBCompilerType) As System.Collections.ObjectModel.Collection(Of String) Implements IQVBObject.SampleEntries
 
-        ' Only VisualBasic gets the VB sample. Every other compiler type, including any added
+        ' Only VB gets the VB sample. Every other compiler type, including any added
         ' to the enum later, falls through to the C# sample.
         Select Case compilerType
-            Case TelreTro.QVB.Common.Settings.QVBCompilerType.VisualBasic
+            Case TelreTro.QVB.Common.Settings.QVBCompilerType.VB
                 ' SuggestedName is the only format argument, so the template can refer to it
                 ' only as {0}. The invariant culture keeps the generated sample the same on
                 ' every machine locale. A template with an unescaped brace or an index above 0

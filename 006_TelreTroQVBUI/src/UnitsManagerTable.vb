@@ -2,6 +2,7 @@ Option Explicit On
 Option Strict On
 Imports System.Collections.Generic
 
+Imports TelreTro.QVB.Common
 Imports TelreTro.QVB.Common.CommonFunctions
 Imports TelreTro.QVB.Common.Settings
 Imports TelreTro.QVB.Common.SheetModel
@@ -210,14 +211,14 @@ Friend Class UnitsManagerTable
         Try
             With item
                 Dim convertToBase As Double = mSampleNumber
-                Dim convertToOther As Double = .Convert(convertToBase, ConvertDirection.ToOther, chkAutoRound.Checked)
+                Dim convertToOther As Double = .Convert(convertToBase, ConvertDirection.EnglishToMetric, chkAutoRound.Checked)
                 text1 = String.Format( _
                             System.Globalization.CultureInfo.CurrentCulture, _
                             My.Resources.Convert1, _
                             convertToBase, .EnglishUnits, convertToOther, .MetricUnits)
                 ' Uses the same input number as the first line, converted in the opposite
                 ' direction.
-                convertToOther = .Convert(convertToBase, ConvertDirection.ToBase, chkAutoRound.Checked)
+                convertToOther = .Convert(convertToBase, ConvertDirection.MetricToEnglish, chkAutoRound.Checked)
                 text2 = String.Format( _
                             System.Globalization.CultureInfo.CurrentCulture, _
                             My.Resources.Convert1, _
@@ -420,10 +421,10 @@ Friend Class UnitsManagerTable
         ' Writes straight to the workspace settings, not to mUnitsManager, so Cancel does not undo
         ' it and mDirty is not set.
         With mParent.CommonSettings.WorkspaceSettings
-            If .ApplicationUnits = BaseUnits.Base Then
-                .ApplicationUnits = BaseUnits.Other
+            If .ApplicationUnits = BaseUnits.USEnglish Then
+                .ApplicationUnits = BaseUnits.Metric
             Else
-                .ApplicationUnits = BaseUnits.Base
+                .ApplicationUnits = BaseUnits.USEnglish
             End If
         End With
         UpdateAppUnits()

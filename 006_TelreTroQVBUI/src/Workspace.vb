@@ -54,7 +54,7 @@ Partial Public Class Workspace
     Private Const UndoManagerSize As Integer = 20
     Private Const SuggestedNameText As String = "Workspace"
     Private Const DoubleBufferedProperty As String = "DoubleBuffered"
-    Private Const RequiredReference1 As String = "QVBCommon.dll"
+    Private Const RequiredReference1 As String = "TelreTroQVBCommon.dll"
     Private Const TextPropertyNameText As String = "Text"
 
     Private _Sheet As Sheet
@@ -76,6 +76,10 @@ Partial Public Class Workspace
     Private _CopyRange As CopyRange
 
 #End Region ' Constants and Instance Variables
+
+    Friend Sub New(ByRef Parent As UIManager, ByRef CurrentTabPage As TabPage, ByRef WorkspaceGrid As Control)
+        MyBase.New(Parent, CurrentTabPage, WorkspaceGrid)
+    End Sub
 
 
 #Region "Workspace - Public Methods, Properties and Events"
@@ -396,10 +400,10 @@ Partial Public Class Workspace
     <SafetyMark(SafetyMarkType.Hidden)> _
     Public Function SampleEntries(ByVal compilerType As QVBCompilerType) As Collection(Of String) Implements IQVBObject.SampleEntries
 
-        ' Every compiler type other than VBCompiler gets the C# sample, and SuggestedName fills
+        ' Every compiler type other than VB gets the C# sample, and SuggestedName fills
         ' the sample's format placeholder.
         Select Case compilerType
-            Case QVBCompilerType.VBCompiler
+            Case QVBCompilerType.VB
                 SampleEntries = New Collection(Of String)
                 SampleEntries.Add(String.Format(CultureInfo.InvariantCulture, My.Resources.WorkspaceSampleVB, SuggestedName))
             Case Else
@@ -489,11 +493,11 @@ Partial Public Class Workspace
                  "U.S. English or Metric as a " & _
                  "SheetModel.BaseUnits enumeration.")>
     Public Function NotApplicationUnits() As BaseUnits
-        ' Any units other than US_English map to US_English.
-        If ApplicationUnits() = BaseUnits.US_English Then
+        ' Any units other than USEnglish map to USEnglish.
+        If ApplicationUnits() = BaseUnits.USEnglish Then
             Return BaseUnits.Metric
         Else
-            Return BaseUnits.US_English
+            Return BaseUnits.USEnglish
         End If
     End Function
 
@@ -1070,11 +1074,11 @@ Partial Public Class Workspace
 #Region "UpdateCells"
 
     Friend Overloads Sub UpdateCells()
-        UpdateCells(Sheet.Cells, ChangedPropertyType.Unknown, False)
+        UpdateCells(Sheet.Cells, ChangedPropertyType.All, False)
     End Sub
 
     Friend Overloads Sub UpdateCells(ByVal cells As CellDictionary)
-        UpdateCells(cells, ChangedPropertyType.Unknown, True)
+        UpdateCells(cells, ChangedPropertyType.All, True)
     End Sub
 
     ''' <summary>
@@ -1306,7 +1310,7 @@ Partial Public Class Workspace
         ' Raw Text rather than FormattedText, so a restore writes back what was entered rather
         ' than its display form.
         Dim data As New SheetData(GetSheetTextArray(False))
-        Call Me.MyUndoManager.Push(New Common.UndoEntry(data, command, UndoEntry.SheetLevelType.WorkspaceLevel))
+        Call Me.MyUndoManager.Push(New Common.UndoEntry(data, command, 0))
     End Sub
 
     Friend Function SheetToHTML() As String
@@ -1319,7 +1323,7 @@ Partial Public Class Workspace
     Friend Sub UpdateSheet()
         MyUIManager.ProgressStart(Resources.UpdatingSheet)
 
-        UpdateSheet(SheetCommand.UnknownCommand)
+        UpdateSheet(SheetCommand.None)
 
         MyUIManager.ProgressEnd(Resources.SheetUpdated)
     End Sub
@@ -1979,8 +1983,8 @@ Partial Public Class Workspace
                 'Column Header should be centered if text if Left to Right, 
                 'Top to Bottom
                 Dim thisAlignment As TextAlignmentType = column.Alignment
-                If thisAlignment = TextAlignmentType.Unknown Then
-                    thisAlignment = TextAlignmentType.Center
+                If thisAlignment = TextAlignmentType.UseDefault Then
+                    thisAlignment = TextAlignmentType.MiddleCenter
                 End If
                 .Columns.Item(c).HeaderCell.Style.Alignment = CommonFunctions.GetDGVAlignment(thisAlignment)
 
@@ -2018,8 +2022,8 @@ Partial Public Class Workspace
 
                 'Row Alignment based on Sheet or Column Properties
                 Dim thisAlignment As TextAlignmentType = row.Alignment
-                If thisAlignment = TextAlignmentType.Unknown Then
-                    thisAlignment = TextAlignmentType.Center
+                If thisAlignment = TextAlignmentType.UseDefault Then
+                    thisAlignment = TextAlignmentType.MiddleCenter
                 End If
                 .Rows.Item(r).HeaderCell.Style.Alignment = CommonFunctions.GetDGVAlignment(thisAlignment)
 
@@ -2046,7 +2050,7 @@ Partial Public Class Workspace
                     ' ClearCells uses this location to find the sheet cell behind a grid cell.
                     c.Tag = cell.Location
 
-                    UpdateCell(cell, ChangedPropertyType.Unknown, False)
+                    UpdateCell(cell, ChangedPropertyType.All, False)
                 Next
             Next
         End With
@@ -2063,10 +2067,10 @@ Partial Public Class Workspace
 
         Dim SheetInstance As Sheet = Sheet    'purely to make speed faster
 
-        ' UnknownCommand, used by the parameterless UpdateSheet, only refreshes grid lines and
+        ' None, used by the parameterless UpdateSheet, only refreshes grid lines and
         ' grid color; each other command touches just its own setting.
         Select Case command
-            Case SheetCommand.DrawAllBorders, SheetCommand.UnknownCommand
+            Case SheetCommand.ChangeBorder, SheetCommand.None
                 If SheetInstance.ShowGrid = True Then
                     DataGridView.CellBorderStyle = DataGridViewCellBorderStyle.Single
                 Else
@@ -2075,7 +2079,7 @@ Partial Public Class Workspace
                 DataGridView.GridColor = SheetInstance.GridColor
             ' Grid cells are read-only only while the sheet locks read-only cells; otherwise every
             ' cell is editable. UpdateCell applies the same rule.
-            Case SheetCommand.LockReadOnly
+            Case SheetCommand.LockReadOnlyCells
                 For Each cell As Cell In SheetInstance.Cells.Values
                     If SheetInstance.LockReadOnlyCells Then
                         'If Dictionary greater than DataGridView then something is not right and needs to be fixed 
@@ -2084,7 +2088,7 @@ Partial Public Class Workspace
                         DataGridView(cell.Column.Number - 1, cell.Row.Number - 1).ReadOnly = False
                     End If
                 Next
-            Case SheetCommand.SetSheet
+            Case SheetCommand.All
                 'Update All Columns
                 For Each column As Column In SheetInstance.Columns
                     UpdateColumn(column, False)
@@ -2093,13 +2097,13 @@ Partial Public Class Workspace
                 For Each row As Row In SheetInstance.Rows
                     UpdateRow(row, False)
                 Next
-            Case SheetCommand.AutoSizeColumns
+            Case SheetCommand.AutoSizeColumn
                 If SheetInstance.AutoSizeColumns Then
                     DataGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
                 Else
                     DataGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
                 End If
-            Case SheetCommand.AutoSizeRows
+            Case SheetCommand.AutoSizeRow
                 If SheetInstance.AutoSizeRows Then
                     DataGridView.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
                 Else
@@ -2179,9 +2183,9 @@ Partial Public Class Workspace
             'Alignment, WordWrap, 
             'Margin, Padding, ForeColor, BackColor, Font, ReadOnly
 
-            If propertyChanged = ChangedPropertyType.CellError OrElse
-                propertyChanged = ChangedPropertyType.Unknown Then
-                ' Each block below runs only for its own change kind or for Unknown, which
+            If propertyChanged = ChangedPropertyType.ErrorText OrElse
+                propertyChanged = ChangedPropertyType.All Then
+                ' Each block below runs only for its own change kind or for All, which
                 ' refreshes everything. Each compares against the effective value, own style else
                 ' grid default, and assigns only when it differs.
                 If .ErrorText <> cell.ErrorText Then
@@ -2190,8 +2194,8 @@ Partial Public Class Workspace
             End If
 
             'ToolTipText 
-            If propertyChanged = ChangedPropertyType.CellToolTip OrElse
-                propertyChanged = ChangedPropertyType.Unknown Then
+            If propertyChanged = ChangedPropertyType.ToolTip OrElse
+                propertyChanged = ChangedPropertyType.All Then
                 If .ToolTipText <> cell.ToolTip Then
                     .ToolTipText = cell.ToolTip
                 End If
@@ -2207,8 +2211,8 @@ Partial Public Class Workspace
             'Alignment, 
             Dim alignment1 As DataGridViewContentAlignment
             Dim alignment2 As TextAlignmentType
-            If propertyChanged = ChangedPropertyType.CellAlignment OrElse _
-                propertyChanged = ChangedPropertyType.Unknown Then
+            If propertyChanged = ChangedPropertyType.Alignment OrElse _
+                propertyChanged = ChangedPropertyType.All Then
 
 
                 ' if not set, the align the same as the DataGridView
@@ -2238,7 +2242,7 @@ Partial Public Class Workspace
             Dim ddgvt As DataGridViewTriState 'TriState.True, TriState.NotSet, TriState.False
             Dim currentWrap As DataGridViewTriState
             If propertyChanged = ChangedPropertyType.WordWrap OrElse _
-                propertyChanged = ChangedPropertyType.Unknown Then
+                propertyChanged = ChangedPropertyType.All Then
 
                 'If false, set to false, true set to true
                 If cell.WordWrap Then
@@ -2262,7 +2266,7 @@ Partial Public Class Workspace
             Dim fntOld As Font
             If propertyChanged = ChangedPropertyType.Font OrElse _
                 propertyChanged = ChangedPropertyType.CellOverride OrElse _
-                propertyChanged = ChangedPropertyType.Unknown Then
+                propertyChanged = ChangedPropertyType.All Then
                 'Set property in cell font that has changed
                 If .Style.Font Is Nothing Then
                     fntOld = .DataGridView.DefaultCellStyle.Font
@@ -2276,7 +2280,7 @@ Partial Public Class Workspace
             Dim clrOld As Color
             If propertyChanged = ChangedPropertyType.ForeColor OrElse _
                 propertyChanged = ChangedPropertyType.CellOverride OrElse _
-                propertyChanged = ChangedPropertyType.Unknown Then
+                propertyChanged = ChangedPropertyType.All Then
                 'Returns SystemColors.Window.IsEmpty
                 If .Style.ForeColor.Equals(Color.Empty) Then
                     clrOld = .DataGridView.DefaultCellStyle.ForeColor
@@ -2297,7 +2301,7 @@ Partial Public Class Workspace
                 propertyChanged = ChangedPropertyType.CellStyle OrElse _
                 propertyChanged = ChangedPropertyType.Text OrElse _
                 propertyChanged = ChangedPropertyType.CellType OrElse _
-                propertyChanged = ChangedPropertyType.Unknown Then
+                propertyChanged = ChangedPropertyType.All Then
 
 
                 If .Style.BackColor.Equals(Color.Empty) Then
@@ -2313,7 +2317,7 @@ Partial Public Class Workspace
             Dim fReadOnly As Boolean
             If propertyChanged = ChangedPropertyType.ReadOnly OrElse _
                 propertyChanged = ChangedPropertyType.CellOverride OrElse _
-                propertyChanged = ChangedPropertyType.Unknown Then
+                propertyChanged = ChangedPropertyType.All Then
                 ' The grid's read-only state mirrors cell.ReadOnly only while
                 ' Sheet.LockReadOnlyCells is set.
                 If Sheet.LockReadOnlyCells Then
@@ -2325,8 +2329,8 @@ Partial Public Class Workspace
             End If
 
             'Border for cell type
-            If propertyChanged = ChangedPropertyType.Border OrElse
-                propertyChanged = ChangedPropertyType.Unknown Then
+            If propertyChanged = ChangedPropertyType.ShowBorder OrElse
+                propertyChanged = ChangedPropertyType.All Then
                 ' Only text box and drop-down grid cells are the custom types with ShowBorder.
                 ' UpdateCellType has already made the grid cell match cell.CellType, so each cast
                 ' matches its branch.
@@ -2368,7 +2372,7 @@ Partial Public Class Workspace
                         Dim newCell As DataGridViewTextBoxCell2 = DirectCast(.Item(column, row), DataGridViewTextBoxCell2)
                         newCell.Tag = cell.Location
                     End If
-                Case SheetCellType.Link
+                Case SheetCellType.Hyperlink
                     If Not TypeOf (oldCell) Is DataGridViewLinkCell Then
                         .Item(column, row) = New DataGridViewLinkCell()
                         Dim newCell As DataGridViewLinkCell = DirectCast(.Item(column, row), DataGridViewLinkCell)
@@ -2391,7 +2395,7 @@ Partial Public Class Workspace
                         Dim newCell As DataGridViewCheckBoxCell = DirectCast(.Item(column, row), DataGridViewCheckBoxCell)
                         newCell.Tag = cell.Location
                     End If
-                Case SheetCellType.Image
+                Case SheetCellType.Picture
                     If Not TypeOf (oldCell) Is DataGridViewImageCell Then
                         .Item(column, row) = New DataGridViewImageCell()
                         Dim newCell As DataGridViewImageCell = DirectCast(.Item(column, row), DataGridViewImageCell)
@@ -2450,14 +2454,14 @@ Partial Public Class Workspace
                 Case SheetCellType.Checkbox
                     'Boolean Field
                     .Value = cell.BooleanValue
-                Case SheetCellType.Image
+                Case SheetCellType.Picture
                     ' A cell with no picture shows the placeholder image from the resources.
                     If cell.Picture Is Nothing Then
                         .Value = Resources.EmptyPictureCell
                     Else
                         .Value = cell.Picture
                     End If
-                Case SheetCellType.Button, SheetCellType.Link, SheetCellType.Textbox
+                Case SheetCellType.Button, SheetCellType.Hyperlink, SheetCellType.Textbox
                     'Formatted Text - Button caption, link text, textbox text
                     If .Value Is Nothing OrElse _
                     ObjectText(.Value) <> cell.FormattedText.ToString Then

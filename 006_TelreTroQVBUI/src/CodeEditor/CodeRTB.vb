@@ -2,6 +2,7 @@ Option Explicit On
 Option Strict On
 
 Imports TelreTro.QVB.Common
+Imports CommonConstants = TelreTro.QVB.Common.NativeMethods
 Imports TelreTro.QVB.UI.Support
 Imports System.Drawing.Printing
 
@@ -87,7 +88,7 @@ Friend Class CodeRTB
     ''' RichTextBox separates lines with Lf alone. This returns the text with CrLf line endings.
     ''' </summary>
     Public Function CrLfText() As String
-        Return (MyBase.Text.Replace(ControlChars.Lf, ControlChars.CrLf))
+        Return (MyBase.Text.Replace(ControlChars.CrLf, ControlChars.Lf).Replace(ControlChars.Lf, ControlChars.CrLf))
     End Function
 
     Friend ReadOnly Property MyUndoManager() As CodeRTBUndoManager

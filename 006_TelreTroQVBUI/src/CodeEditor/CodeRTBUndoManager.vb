@@ -5,7 +5,7 @@ Class CodeRTBUndoManager
     Inherits UndoManager
 
     Friend Sub New(ByVal parent As CodeRTB, ByVal Size As Integer)
-        MyBase.New(parent, Size, CommonTypes.UndoManagerType.None, "")
+        MyBase.New(parent, Size, CommonTypes.UndoManagerType.Strings, "")
     End Sub
 
     Public Overrides Function Undo() As UndoEntry
@@ -16,9 +16,9 @@ Class CodeRTBUndoManager
             If (CanRedo() = False AndAlso ShouldPush(p.Rtf)) Then
                 Push(New UndoEntry(p.Rtf, VBCodeFormatter.FormatterCommandType.FormatLines.ToString, p.SelectionStart))
             End If
-            ' The left entry is marked Redo so it can be reached again; the step back then returns
+            ' The left entry is marked CanRedo so it can be reached again; the step back then returns
             ' the previous entry.
-            undoEntries(Current).UndoState = CommonTypes.UndoStateType.Redo
+            undoEntries(Current).UndoState = CommonTypes.UndoStateType.CanRedo
             Current = Decrement(Current)
             Return undoEntries(Current)
         Else

@@ -242,7 +242,8 @@ Friend Class VBCodeFormatter : Implements IDisposable
         selLen = lineLen
         RTB.SelectionStart = selstart
         RTB.SelectionLength = selLen
-        RTB.SelectedRtf = text
+        ' Mono throws on an empty SelectedRtf at the end of the text; an empty line needs no RTF.
+        If text = "" Then RTB.SelectedText = text Else RTB.SelectedRtf = text
 
         Dim aftercount As Integer
         If (RTB.Lines.Count > 0) Then

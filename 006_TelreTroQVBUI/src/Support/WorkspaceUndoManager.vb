@@ -8,7 +8,7 @@ Namespace Support
         Inherits UndoManager
 #Region "Public Methods"
         Friend Sub New(ByVal parent As Workspace, ByVal Size As Integer)
-            MyBase.New(parent, Size, UndoManagerType.SheetModel, SheetData.GetEmptyObject(26, 99))
+            MyBase.New(parent, Size, UndoManagerType.SheetData, SheetData.GetEmptyObject(26, 99))
         End Sub
 
         Public Overrides Function Undo() As UndoEntry
@@ -22,7 +22,7 @@ Namespace Support
                         Push(New UndoEntry(CurrentState, "Undo", 0))
                     End If
                 End If
-                UndoEntries(Current).UndoState = UndoStateType.Reverted
+                UndoEntries(Current).UndoState = UndoStateType.CanRedo
 
                 Current = Decrement(Current)
                 Return UndoEntries(Current)
