@@ -243,6 +243,7 @@ Public Class SampleUI
                     txtCode.Text = .DataObjects.CodeText
                     LoadReferences(.DataObjects.ReferencedAssemblies)
                     CompilerSettings = .DataObjects.CompilerSettings
+                    ppgCompiler.SelectedObject = CompilerSettings
 
                 End With
             End If
