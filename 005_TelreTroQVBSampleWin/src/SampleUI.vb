@@ -138,7 +138,7 @@ Public Class SampleUI
     Private Sub LoadReferences(ByVal references As ReferenceDictionary)
         txtReferences.Clear()
         For Each ReferenceEntry As ReferenceEntry In references.Values
-            ' One file name per line. ReadReferences reads this text back by splitting on CRLF.
+            ' One file name per line. ReadReferences reads this text back by splitting on LF.
             txtReferences.Text = CommonFunctions.AddLine(txtReferences.Text, ReferenceEntry.FileName)
         Next
     End Sub
@@ -147,7 +147,8 @@ Public Class SampleUI
         ' The helper is cleared first so that lines removed from the box are removed from the
         ' build. Blank lines are skipped, and an empty box leaves no references.
         QVBHelper.ClearReferences()
-        Dim ReferenceLines() As String = Split(txtReferences.Text.Trim, vbCrLf)
+        ' A line typed under Mono ends in LF alone; each line is trimmed of its CR below.
+        Dim ReferenceLines() As String = Split(txtReferences.Text.Trim, vbLf)
 
         For Each ReferenceLine As String In ReferenceLines
             If ReferenceLine.Trim.Length > 0 Then
