@@ -173,7 +173,8 @@ Partial Friend Class MainUI
 
         ' After editing, the grid goes back to showing the formatted text, not what was typed.
         ' Every finished edit records an undo step, whether or not the value changed.
-        dgvc.Value = localCell.FormattedText
+        ' A check box cell takes a Boolean; Mono shows the text "True" unchecked.
+        dgvc.Value = If(localCell.CellType = SheetCellType.Checkbox, CObj(localCell.BooleanValue), localCell.FormattedText)
         mUIManager.Workspace.SaveUndo(My.Resources.CellEndEdit)
         'Some cells can start a command when the data in the cell changes. 
         'That is radio buttons wihin the same group and checkboxes.

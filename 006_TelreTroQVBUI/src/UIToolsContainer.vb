@@ -33,10 +33,6 @@ Friend Class UIToolsContainer
     Private Sub Setup()
 
         With mUIToolsBase
-            ' Setup the Size, etc.
-            Width = .Size.Width
-            Height = .Size.Height
-
             ' All three spots are captured before any button moves, because each branch swaps
             ' buttons into one another's original places.
             Dim posA As Point = New Point(cmdAccept.Left, cmdAccept.Top)
@@ -179,6 +175,9 @@ Friend Class UIToolsContainer
                         cmdAccept.Text = My.Resources.Resources.Ok
                     End If
             End Select
+            ' Setup the Size, etc. after the buttons are shown: Mono does not anchor hidden controls.
+            Width = .Size.Width
+            Height = .Size.Height
         End With
 
         ' Indeterminate means no pending check change, so the list count is used as it stands.
@@ -247,7 +246,7 @@ Friend Class UIToolsContainer
                 ' Unchecked, which re-enters this method.
                 If mUIToolsBase.ToolsType = UIToolsType.OptionList And newValue = CheckState.Checked Then
                     ' Remove all other checks
-                    For Each i As Integer In lstChecked.CheckedIndices
+                    For Each i As Integer In lstChecked.CheckedIndices.Cast(Of Integer).ToList()
                         lstChecked.SetItemChecked(i, False)
                     Next
                 End If

@@ -436,7 +436,7 @@ Partial Public Class Workspace
 
     <Description("Returns the number of columns currently, and actually, visible in the Workspace tab page.")>
     Public Function VisibleColumns() As Integer
-        Return DataGridView.Columns.GetColumnCount(DataGridViewElementStates.Visible)
+        Return DataGridView.Columns.Cast(Of DataGridViewColumn).Count(Function(c) c.Visible)
     End Function
 
     <Description("Returns the number of rows currently, and actually, visible in the Workspace tab page.")>
@@ -2190,6 +2190,8 @@ Partial Public Class Workspace
                 ' grid default, and assigns only when it differs.
                 If .ErrorText <> cell.ErrorText Then
                     .ErrorText = cell.ErrorText
+                    ' Mono does not redraw a cell whose error text changed.
+                    .DataGridView.InvalidateCell(dgvCell)
                 End If
             End If
 
@@ -2411,6 +2413,8 @@ Partial Public Class Workspace
                 Case Else
                     Throw New QVBException(Resources.ErrorUnknown)
             End Select
+            ' Mono inserts a cell set through Item instead of replacing it; drop the old one.
+            If .Rows(row).Cells.Count > .ColumnCount Then .Rows(row).Cells.RemoveAt(column + 1)
         End With
     End Sub
 

@@ -59,8 +59,8 @@ Public Class StringCollectionEditor
         Dim l As String()
         Dim s As String
 
-        ' Splits only on CRLF and drops empty lines, so "a" CRLF CRLF "b " gives "a" and "b".
-        l = txtStrings.Text.Trim.Split(New String() {vbCrLf}, StringSplitOptions.RemoveEmptyEntries)
+        ' Splits on CRLF or LF (Mono) and drops empty lines, so "a" CRLF CRLF "b " gives "a" and "b".
+        l = txtStrings.Text.Trim.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
         ' Clears and refills the caller's own collection object, and only on OK.
         mStringCollection.Clear()
         For Each s In l
