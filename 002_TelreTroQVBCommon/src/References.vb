@@ -50,7 +50,7 @@ Public Class ReferenceEntry
 
     Public ReadOnly Property IsRequiredText As String
         Get
-            Return CommonFunctions.YesNo(Requirement >= ReferenceRequirement.Required)
+            Return CommonFunctions.YesNo(Requirement > ReferenceRequirement.Required)
         End Get
     End Property
 

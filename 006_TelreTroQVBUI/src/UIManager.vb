@@ -1421,10 +1421,10 @@ Public Class UIManager
                 CustomMessageBoxButton.Button1, CustomMessageBoxButton.Button1, listW, listH, buttonSeperator, position)
         End If
 
-        If result = CustomMessageBoxButton.Button1 Then
+        If result = CustomMessageBoxButton.Button2 Then
             Return TriState.UseDefault
 
-        ElseIf result = CustomMessageBoxButton.Button2 Then
+        ElseIf result = CustomMessageBoxButton.Button3 Then
             Return TriState.True
 
         Else

@@ -13,6 +13,7 @@ Friend Class UIModifyReferences
     ''' </summary>
     Private mUIReferences As UIReferences
     Private mModifyType As UIOptions.ModifyType
+    Private mFilename As String
 
     ' Reference to the parent UI manager
     Private mParent As UIManager
@@ -32,6 +33,7 @@ Friend Class UIModifyReferences
 
         ' Save type of modification
         mModifyType = ModifyType
+        mFilename = Filename
 
         ' Configure the UI
         Setup(Filename)
@@ -233,7 +235,7 @@ Friend Class UIModifyReferences
             If mUIReferences.CurrentReferences.ContainsKey(filetitleUpperCase) Then
                 ' Return false if we're adding a single file, or it's edit and the name has been changed
                 If mModifyType = UIOptions.ModifyType.AddSingle OrElse _
-                    mModifyType = UIOptions.ModifyType.Edit AndAlso filetitleUpperCase <> filetitle.ToUpperInvariant Then
+                    mModifyType = UIOptions.ModifyType.Edit AndAlso filetitleUpperCase <> Common.CommonFunctions.GetFileTitle(mFilename, False).ToUpperInvariant Then
                     Common.CommonFunctions.MessageBox2(mParent.AppTitle, _
                         String.Format(System.Globalization.CultureInfo.CurrentCulture, _
                             My.Resources.ReferenceAlreadyExists, vbCrLf & vbCrLf & mUIReferences.CurrentReferences.Item(filetitleUpperCase).FileName))

@@ -271,7 +271,6 @@ Friend Class UIOptions
     ''' content 120 and header 80 gives 120.
     ''' </summary>
     Private Sub ResizeReferenceColumns()
-        lstReferences.BeginUpdate()
         For Each ch As ColumnHeader In lstReferences.Columns
             ch.AutoResize(ColumnHeaderAutoResizeStyle.ColumnContent)
             Dim w1 As Integer = ch.Width
@@ -279,7 +278,6 @@ Friend Class UIOptions
             Dim w2 As Integer = ch.Width
             ch.Width = Math.Max(w1, w2)
         Next
-        lstReferences.EndUpdate()
 
     End Sub
 
@@ -658,8 +656,8 @@ Friend Class UIOptions
                     Dim index As Integer = AddReference(uiRefs.SingleReference)
                     SelectLastItem(lstReferences)
                 End If
-                ResizeReferenceColumns()
                 lstReferences.EndUpdate()
+                ResizeReferenceColumns()
                 mReferencesDirty = True
             End If
 
@@ -694,8 +692,8 @@ Friend Class UIOptions
                         SelectLastItem(lstReferences)
                     Next
                 End If
-                ResizeReferenceColumns()
                 lstReferences.EndUpdate()
+                ResizeReferenceColumns()
                 mReferencesDirty = True
             End If
 
@@ -773,6 +771,7 @@ Friend Class UIOptions
                         chkFormatOnPropertChange.Checked = True
                     End If
                     mEditorUIDirty = True
+                    ppgUI.Refresh()
                 End If
                 If Not .DisableProjectOptions Then
                     mProjectSettings.Reset()
@@ -790,6 +789,7 @@ Friend Class UIOptions
                 End If
                 If Not .DisableCompilerOptions Then
                     mCompilerSettings.Reset()
+                    ppgCompiler.Refresh()
                 End If
                 If Not .DisableReferenceOptions Then
                     lstReferences.Items.Clear()
