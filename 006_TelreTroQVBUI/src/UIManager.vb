@@ -481,6 +481,10 @@ Public Class UIManager
                         autoSaveName)
                 Else
                     msg = My.Resources.ApplicationCrashedBackupSaved1
+                    RecentFiles.Add(autoSaveName)
+                    UISettings.RecentFilesArray = RecentFiles.GetArray()
+                    UISettings.Save()
+                    UISettings.Persist()
                 End If
             Else
                 msg = My.Resources.ApplicationCrashedBackupNotSaved
@@ -1523,7 +1527,7 @@ Public Class UIManager
         End If
 
         ' Set the file info title if empty or untitled
-        If CommonSettings.ProjectSettings.InfoTitle = "" OrElse CommonSettings.ProjectSettings.InfoTitle = My.Resources.Untitled Then
+        If Not AutoSave AndAlso (CommonSettings.ProjectSettings.InfoTitle = "" OrElse CommonSettings.ProjectSettings.InfoTitle = My.Resources.Untitled) Then
             CommonSettings.ProjectSettings.InfoTitle = CommonFunctions.GetFileTitle(filename, True)
         End If
 
@@ -1890,9 +1894,11 @@ Public Class UIManager
 
     Private Sub mDocPrinter_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles mRTBDocPrinter.PrintPage
 
+        Dim pageStart As Integer = mCheckPrint
         mCheckPrint = mPrintingRTB.PrintRTB(mCheckPrint, mPrintingRTB.TextLengthA(), e)
 
-        If mCheckPrint < mPrintingRTB.TextLengthA() Then
+        ' A page that printed nothing ends the job; under Mono EM_FORMATRANGE always returns 0.
+        If mCheckPrint > pageStart AndAlso mCheckPrint < mPrintingRTB.TextLengthA() Then
             e.HasMorePages = True
         Else
             e.HasMorePages = False
@@ -2166,6 +2172,8 @@ Public Class UIManager
             'Not Found;
             Return False
         Else
+            ' Mono's Find returns the place without selecting it.
+            RTB.Select(nPos, FindText.Length)
             Return True
         End If
 
@@ -2402,15 +2410,9 @@ Public Class UIManager
 
         If _UI.cmbSubs.Enabled Then
             _UI.cmbSubs.Focus()
-            Dim ptTarget As Point = New Point(0, 0)
-            Dim pt As PointStructure
-            Dim ptScreen As Point
-            Call NativeMethods.GetCursorPos(pt)
-            ptScreen = _UI.cmbSubs.Control.PointToScreen(ptTarget)
-            Call NativeMethods.SetCursorPos(ptScreen.X, ptScreen.Y)
-            NativeMethods.MouseEvent(NativeMethods.MOUSEEVENTF_LEFTDOWN, 0, 0, 0, Nothing)
-            NativeMethods.MouseEvent(NativeMethods.MOUSEEVENTF_LEFTUP, 0, 0, 0, Nothing)
-            Call NativeMethods.SetCursorPos(pt.X, pt.Y)
+            ' Click the list and open it without the user32 cursor calls, which Mono lacks.
+            _UI.cmbSubs.PerformClick()
+            _UI.cmbSubs.DroppedDown = True
         End If
     End Sub
 

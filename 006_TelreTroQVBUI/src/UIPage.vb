@@ -155,6 +155,8 @@ Public MustInherit Class UIPage
     If Me.Parent.VisibleUIPagesCount <= 1 Then
       Throw New QVBException(My.Resources.AtLeastOneTabMustBeVisible1)
     Else
+      ' Mono fails to remove the selected tab while its page has the focus: select a neighbour first.
+      If Me.TabControl.SelectedTab Is Me.TabPage Then Me.TabControl.SelectedIndex = If(Me.TabControl.SelectedIndex = 0, 1, Me.TabControl.SelectedIndex - 1)
       Me.TabControl.TabPages.Remove(Me.TabPage)
     End If
   End Sub

@@ -76,7 +76,7 @@ Namespace FileManager
       Dim path As String = CommonFunctions.AppTempPath()
       If Not Directory.Exists(path) Then Return
       For Each file As String In Directory.GetFiles(path)
-        If CommonFunctions.GetFileTitle(file, False) = My.Resources.SafeToDeleteFilename Then Continue For
+        If CommonFunctions.GetFileTitle(file, False) = My.Resources.SafeToDeleteFilename OrElse CommonFunctions.GetFileTitle(file, False) = AutoSaveFileName Then Continue For
         Try
           IO.File.Delete(file)
         Catch ex As IOException

@@ -280,6 +280,8 @@ Friend Class CodeRTB
         ' stops at the first non-tab, so spaces are not carried over. One extra tab is added when
         ' that line opens a block.
         If e.KeyChar = ControlChars.Cr Then
+            ' Mono raises KeyPress before it adds the new line; add it first, as Windows does.
+            If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not MyBase.ReadOnly Then Me.SelectedText = vbLf : e.Handled = True
 
             ' The check against 0 keeps the index from becoming -1 on the first line.
             If Me.mCurrentLine > 0 Then

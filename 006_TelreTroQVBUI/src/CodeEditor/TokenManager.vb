@@ -606,7 +606,9 @@ Namespace CodeEditor
             ' Selecting all the text lets SelectedRtf return the formatted line as one RTF string.
             parent.TokenRTB.SelectionStart = 0
             parent.TokenRTB.SelectionLength = parent.TokenRTB.TextLength
-            Me.mNewLineRTF = parent.TokenRTB.SelectedRtf
+            ' Mono ends SelectedRtf with the \par that Windows leaves out of a line; inserted back, it adds a
+            ' line, or fails at the end of the text.
+            Me.mNewLineRTF = parent.TokenRTB.SelectedRtf.Replace("\par" & vbLf & "}", vbLf & "}")
 
         End Sub
 
