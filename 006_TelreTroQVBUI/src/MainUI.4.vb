@@ -155,7 +155,7 @@ Partial Class MainUI
                 ' The rules view opens only when at least one cell has validation.
                 mUIManager.ShowValidationRules()
             Else
-                CommonFunctions.MessageBox2(mUIManager.AppTitle, My.Resources.NoCellsToValidate, MessageBoxButtons.OK, MessageBoxIcon.Information, "", "")
+                CommonFunctions.MessageBox2(mUIManager.AppTitle, My.Resources.NoCellsToValidate, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
             CommonFunctions.ErrorBox(Text, ex, System.Reflection.MethodBase.GetCurrentMethod)
@@ -173,7 +173,7 @@ Partial Class MainUI
                 ' which is a wider test than the one for showing the rules.
                 mUIManager.ValidateSheet()
             Else
-                CommonFunctions.MessageBox2(mUIManager.AppTitle, My.Resources.NoCellsToValidate, MessageBoxButtons.OK, MessageBoxIcon.Information, "", "")
+                CommonFunctions.MessageBox2(mUIManager.AppTitle, My.Resources.NoCellsToValidate, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
             CommonFunctions.ErrorBox(Text, ex, System.Reflection.MethodBase.GetCurrentMethod)
@@ -247,7 +247,7 @@ Partial Class MainUI
             ' The replace prompt appears only in run mode when a snapshot already exists; in
             ' design mode a new snapshot replaces the old one without asking.
             If mUIManager.CommonSettings.ProjectSettings.UILocked AndAlso mUIManager.Workspace.SnapshotAvailable Then
-                replaceResult = CommonFunctions.MessageBox2(mUIManager.AppTitle, My.Resources.ASnapshotAlreadyExists, MessageBoxButtons.OKCancel, MessageBoxIcon.Question, "", "")
+                replaceResult = CommonFunctions.MessageBox2(mUIManager.AppTitle, My.Resources.ASnapshotAlreadyExists, MessageBoxButtons.OKCancel, MessageBoxIcon.Question)
             Else
                 replaceResult = Windows.Forms.DialogResult.OK
             End If

@@ -6,7 +6,7 @@ Namespace FileManager
 
   ''' <summary>
   ''' Writes and reads data files and the application's temporary folder. A data file is the
-  ''' DataStoreManager's DataSet: binary (BinaryFormatter) for the .qvbb/.qvbbt extensions, XML
+  ''' DataStoreManager's DataSet: binary (BinaryFormatter) for the ExtensionQVBB/ExtensionQVBBT extensions, XML
   ''' with its schema for any other extension.
   ''' </summary>
   Public NotInheritable Class FileHandler
@@ -76,7 +76,8 @@ Namespace FileManager
       Dim path As String = CommonFunctions.AppTempPath()
       If Not Directory.Exists(path) Then Return
       For Each file As String In Directory.GetFiles(path)
-        If CommonFunctions.GetFileTitle(file, False) = My.Resources.SafeToDeleteFilename OrElse CommonFunctions.GetFileTitle(file, False) = AutoSaveFileName Then Continue For
+        Dim title As String = CommonFunctions.GetFileTitle(file, False)
+        If title = My.Resources.SafeToDeleteFilename OrElse title = AutoSaveFileName Then Continue For
         Try
           IO.File.Delete(file)
         Catch ex As IOException
