@@ -161,8 +161,9 @@ Friend Class UIFind
             ReplaceEnabled = True
         End If
 
-        ' Editor and DecisionTree pages allow find only, and the replace box is disabled as well.
-        If PageType = CommonTypes.UIPageType.Editor Or mParent.GetCurrentUIPageType = CommonTypes.UIPageType.DecisionTree Then
+        ' Output and Console pages allow find only, as a replace would change the code page's text;
+        ' the replace box is disabled as well.
+        If PageType = CommonTypes.UIPageType.Output Or PageType = CommonTypes.UIPageType.Console Or mParent.GetCurrentUIPageType = CommonTypes.UIPageType.DecisionTree Then
             ReplaceEnabled = False
             ReplaceTextFunctional = False
         End If
@@ -236,8 +237,8 @@ Friend Class UIFind
 
             PageType = mParent.GetCurrentUIPageType
 
-            'Can't do replace for decision tree or attributes
-            If PageType = CommonTypes.UIPageType.DecisionTree OrElse PageType = CommonTypes.UIPageType.Editor Then
+            'Can't do replace for output or console: it would change the code page's text
+            If PageType = CommonTypes.UIPageType.DecisionTree OrElse PageType = CommonTypes.UIPageType.Output OrElse PageType = CommonTypes.UIPageType.Console Then
                 CommonFunctions.MessageBox2(mParent.AppTitle, CannotReplaceTextMessage)
                 Exit Sub
             End If
@@ -275,8 +276,8 @@ Friend Class UIFind
             Dim Count As Integer = 0
             PageType = mParent.GetCurrentUIPageType
 
-            'Can't do replace for decision tree or attributes
-            If PageType = CommonTypes.UIPageType.DecisionTree OrElse PageType = CommonTypes.UIPageType.Editor Then
+            'Can't do replace for output or console: it would change the code page's text
+            If PageType = CommonTypes.UIPageType.DecisionTree OrElse PageType = CommonTypes.UIPageType.Output OrElse PageType = CommonTypes.UIPageType.Console Then
                 ' Count stays 0 here, so after the message the label reports zero replacements and
                 ' beeps.
                 CommonFunctions.MessageBox2(mParent.AppTitle, CannotReplaceText)

@@ -122,6 +122,33 @@ Public Class EditorJobsTests
     Assert.Equal("Twice", missing)
   End Sub
 
+  ''' <summary>F2: Find and Replace's Replace All on the code page changes every match and counts them; Edit > Undo brings the old text back.</summary>
+  <Fact>
+  Public Sub ReplaceAllOnTheCodePageCanBeUndone()
+    Dim replaced As String = "", status As String = "", undone As String = ""
+    RunInEditor("", New ProjectSettings, Sub(ui)
+                                           Dim editor = Find(Of RichTextBox)(ui, "rtbEditor")
+                                           Menu(ui, "mnuEdit", "mnuEditFindReplace").PerformClick()
+                                           Dim dialog As Form = ui.OwnedForms.Single(Function(f) f.Name = "UIFind")
+                                           Find(Of TextBox)(dialog, "txtFind").Text = "twice"
+                                           Find(Of TextBox)(dialog, "txtReplace").Text = "Thrice"
+                                           Find(Of Button)(dialog, "cmdReplaceAll").PerformClick()
+                                           replaced = editor.Text
+                                           status = Find(Of Label)(dialog, "lblFindStatus").Text
+                                           dialog.Close()
+                                           Dim undo = Menu(ui, "mnuEdit", "mnuEditUndo"), started = Now
+                                           While Not undo.Enabled AndAlso Now < started.AddSeconds(5)
+                                             Application.DoEvents()
+                                           End While
+                                           undo.PerformClick()
+                                           undone = editor.Text
+                                         End Sub)
+    Assert.Contains("Thrice(21)", replaced)
+    Assert.DoesNotContain("Twice", replaced)
+    Assert.StartsWith("2", status)
+    Assert.Contains("Twice(21)", undone)
+  End Sub
+
   ''' <summary>F3: Format Line cases the keywords; Comment and Uncomment add and take away the comment mark.</summary>
   <Fact>
   Public Sub FormatAndCommentTheCurrentLine()
