@@ -95,12 +95,14 @@ Public Class SampleUI
 
         'Create
         UIObjects = New DatFileUIObjects
-        ' New settings and a new helper drop any objects and references registered earlier.
-        ' Callers that need objects must add them after Reset.
+        ' New settings and a new helper drop any references registered earlier; the helper gets
+        ' the host objects again, so every Run and Edit has them.
         CompilerSettings = New CompilerSettings
         CompilerSettings.CompilerType = CompilerType
         ppgCompiler.SelectedObject = CompilerSettings
         QVBHelper = New QVBHelper
+        QVBHelper.AddObject(InputOutput.SuggestedName, InputOutput)
+        QVBHelper.AddObject("ListObject", Me.ListObject)
 
         ' Shows the fresh helper's references in the box, which acts as the editable copy of the
         ' list.
@@ -117,11 +119,9 @@ Public Class SampleUI
             ' Resets with the current compiler type rather than always VB, so the sample matches
             ' the selected language.
             Reset(CompilerSettings.CompilerType)
-            QVBHelper.AddObject(InputOutput.SuggestedName, InputOutput)
-            QVBHelper.AddObject("ListObject", Me.ListObject)
 
-            ' The code text is generated from the objects registered just above, so it must follow
-            ' the AddObject calls.
+            ' The code text is generated from the objects that Reset registers, so it must follow
+            ' the Reset call.
             txtCode.Text = QVBHelper.CreateCodeText(CompilerSettings.CompilerType)
             LoadReferences(QVBHelper.GetReferences)
 

@@ -83,20 +83,32 @@ Public Class SampleWinJobsTests
   End Sub
 
   <Fact>
-  Public Sub S4_LoadShowsCodeReferencesAndCompilerSettings()
+  Public Sub S4_LoadAtStartShowsTheSavedFileAndRunsItWithTheHostObjects()
     Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dat")
     Dim helper As New QVBHelper
-    helper.AddNeededReference("System.Drawing.dll")
+    Dim code As String
+    Using sample As New SampleUI
+      sample.Show()
+      Settings(sample).CompilerType = QVBCompilerType.CSharp
+      Click(sample, "cmdSample")
+      code = Text(sample, "txtCode").Replace("InputOutput.SelectTab", "ListObject.Add(""one""); InputOutput.SelectTab")
+      For Each reference As String In Text(sample, "txtReferences").Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        helper.AddNeededReference(reference)
+      Next
+    End Using
     Using manager As New QVBManager
-      QVBManager.SaveDataFile(file, manager.CreateDataFile(file, "' saved code", New CompilerSettings With {.CompilerType = QVBCompilerType.CSharp}, New SignatureSettings, helper.GetReferences, Nothing))
+      QVBManager.SaveDataFile(file, manager.CreateDataFile(file, code, New CompilerSettings With {.CompilerType = QVBCompilerType.CSharp}, New SignatureSettings, helper.GetReferences, Nothing))
     End Using
     Using ui As New SampleUI
       ui.Show()
       Find(Of TextBox)(ui, "txtFile").Text = file
       Click(ui, "cmdLoad")
-      Assert.Equal("' saved code", Text(ui, "txtCode"))
+      Assert.Equal(code.Trim, Text(ui, "txtCode").Trim)
       Assert.Contains("System.Drawing.dll", Text(ui, "txtReferences"))
       Assert.Equal(QVBCompilerType.CSharp, Settings(ui).CompilerType)
+      Click(ui, "cmdRun")
+      Assert.True(Text(ui, "txtTextBox1") = "Hello World!", Text(ui, "txtConsole"))
+      Assert.Equal({"one"}, Find(Of ListBox)(ui, "lstListBox").Items.Cast(Of String))
     End Using
     IO.File.Delete(file)
   End Sub
