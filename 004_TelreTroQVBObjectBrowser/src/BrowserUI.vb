@@ -6,23 +6,13 @@ Imports TelreTro.QVB.ObjectBrowser.Support
 ''' below. The filters, splitter positions, bounds and selection are kept in UIStateProperties.
 ''' </summary>
 Public Class BrowserUI
-  Inherits Form
-
-  Friend WithEvents tvwObjects As New TreeView With {.Dock = DockStyle.Fill, .HideSelection = False}
-  Friend WithEvents lvwMembers As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .HeaderStyle = ColumnHeaderStyle.None, .FullRowSelect = True, .MultiSelect = False, .HideSelection = False}
-  Friend txtDetails As New TextBox With {.Dock = DockStyle.Fill, .Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Vertical}
-  Friend WithEvents cboAccess As New ToolStripComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Width = 170}
-  Friend WithEvents cboVisibility As New ToolStripComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Width = 130}
-  Private WithEvents cmdCopy As New ToolStripButton("Copy", My.Resources.Copy)
-  Private WithEvents cmdProperties As New ToolStripButton("Properties", My.Resources.Properties)
-  Private splObjects As New SplitContainer With {.Dock = DockStyle.Fill, .FixedPanel = FixedPanel.Panel1}
-  Private splMembers As New SplitContainer With {.Dock = DockStyle.Fill, .Orientation = Orientation.Horizontal, .FixedPanel = FixedPanel.Panel2}
   Private mManager As BrowserManager
   Private mState As UIStateProperties
   Private mCurrentItem As IObjectBrowserItem
   Private mFonts As New Dictionary(Of FontStyle, Font)
 
   Public Sub New()
+    InitializeComponent()
     ' One image per item type name; the folder image is named by the IsFolder resource.
     Dim images As New ImageList
     For Each key As String In [Enum].GetNames(GetType(ObjectItem.NETObjectItemType)).Concat([Enum].GetNames(GetType(OtherObjectTypes))) _
@@ -31,25 +21,11 @@ Public Class BrowserUI
     Next
     tvwObjects.ImageList = images
     lvwMembers.SmallImageList = images
-    lvwMembers.Columns.Add("")
     cboAccess.Items.AddRange([Enum].GetValues(GetType(AccessSetting)).Cast(Of Object).ToArray)
     cboVisibility.Items.AddRange([Enum].GetValues(GetType(VisibilitySetting)).Cast(Of Object).ToArray)
-    cmdProperties.Enabled = False
-    splMembers.Panel1.Controls.Add(lvwMembers)
-    splMembers.Panel2.Controls.Add(txtDetails)
-    splObjects.Panel1.Controls.Add(tvwObjects)
-    splObjects.Panel2.Controls.Add(splMembers)
-    Controls.Add(splObjects)
-    Dim tools As New ToolStrip
-    tools.Items.AddRange(New ToolStripItem() {cboAccess, cboVisibility, New ToolStripSeparator, cmdCopy, cmdProperties})
-    Controls.Add(tools)
-    ClientSize = New Size(800, 560)
-    MinimizeBox = False
-    ShowInTaskbar = False
-    StartPosition = FormStartPosition.CenterParent
   End Sub
 
-  Public Function ShowMe(parentForm As Form, appTitle As String, icon As Icon, manager As BrowserManager, stateProperties As UIStateProperties) As UIStateProperties
+  Public Function ShowMe(ByVal parentForm As Form, ByVal appTitle As String, ByVal icon As Icon, ByVal manager As BrowserManager, ByVal stateProperties As UIStateProperties) As UIStateProperties
     Text = appTitle
     Me.Icon = icon
     Setup(manager, stateProperties)
@@ -60,7 +36,7 @@ Public Class BrowserUI
   ''' <summary>
   ''' Takes the manager and the state (a new state when Nothing); the tree is built on Load.
   ''' </summary>
-  Friend Sub Setup(manager As BrowserManager, stateProperties As UIStateProperties)
+  Friend Sub Setup(ByVal manager As BrowserManager, ByVal stateProperties As UIStateProperties)
     mState = If(stateProperties, New UIStateProperties)
     If Not mState.Bounds.IsEmpty Then
       StartPosition = FormStartPosition.Manual
@@ -89,7 +65,7 @@ Public Class BrowserUI
         Next
       Next
     Next
-    Dim legend As New TopLevelItem("Legend")
+    Dim legend As New TopLevelItem(My.Resources.Legend)
     Dim legendNode As TreeNode = AddNode(tvwObjects.Nodes, legend, legend.ImageKey, "")
     For Each item As LegendItem In legend.SubItems.Values
       AddNode(legendNode.Nodes, item, item.ImageKey, "")
@@ -106,7 +82,7 @@ Public Class BrowserUI
     Next
   End Sub
 
-  Private Function AddNode(nodes As TreeNodeCollection, item As IObjectBrowserItem, imageKey As String, key As String) As TreeNode
+  Private Function AddNode(ByVal nodes As TreeNodeCollection, ByVal item As IObjectBrowserItem, ByVal imageKey As String, ByVal key As String) As TreeNode
     Dim node As TreeNode = nodes.Add(key, item.ToString, imageKey, imageKey)
     node.Tag = item
     node.NodeFont = StyleFont(item.FontStyle)
@@ -114,7 +90,7 @@ Public Class BrowserUI
     Return node
   End Function
 
-  Private Function StyleFont(style As FontStyle) As Font
+  Private Function StyleFont(ByVal style As FontStyle) As Font
     If Not mFonts.ContainsKey(style) Then mFonts.Add(style, New Font(Font, style))
     Return mFonts(style)
   End Function
@@ -131,7 +107,7 @@ Public Class BrowserUI
     Return CType(mState.VisibilitySetting, SharedFunctions.VisibilityType)
   End Function
 
-  Private Sub ShowDetails(item As IObjectBrowserItem)
+  Private Sub ShowDetails(ByVal item As IObjectBrowserItem)
     mCurrentItem = item
     txtDetails.Text = item.DetailsText
     cmdProperties.Enabled = PropertiesObject() IsNot Nothing
@@ -143,7 +119,7 @@ Public Class BrowserUI
     Return Nothing
   End Function
 
-  Private Sub tvwObjects_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles tvwObjects.AfterSelect
+  Private Sub tvwObjects_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles tvwObjects.AfterSelect
     mState.CurrentObjectKey = e.Node.Name
     mState.CurrentMemberKey = ""
     ShowDetails(CType(e.Node.Tag, IObjectBrowserItem))
@@ -162,14 +138,14 @@ Public Class BrowserUI
     lvwMembers.EndUpdate()
   End Sub
 
-  Private Sub lvwMembers_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lvwMembers.SelectedIndexChanged
+  Private Sub lvwMembers_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lvwMembers.SelectedIndexChanged
     If lvwMembers.SelectedItems.Count = 0 Then Return
     Dim member As MemberItem = CType(lvwMembers.SelectedItems(0).Tag, MemberItem)
     mState.CurrentMemberKey = member.KeyName
     ShowDetails(member)
   End Sub
 
-  Private Sub Filter_Changed(sender As Object, e As EventArgs) Handles cboAccess.SelectedIndexChanged, cboVisibility.SelectedIndexChanged
+  Private Sub Filter_Changed(ByVal sender As Object, ByVal e As EventArgs) Handles cboAccess.SelectedIndexChanged, cboVisibility.SelectedIndexChanged
     ' Setup sets both filters before the manager, so the tree is built once, on Load.
     If mManager Is Nothing Then Return
     mState.AccessSetting = CType(cboAccess.SelectedItem, AccessSetting)
@@ -177,24 +153,24 @@ Public Class BrowserUI
     LoadTree()
   End Sub
 
-  Private Sub cmdCopy_Click(sender As Object, e As EventArgs) Handles cmdCopy.Click
+  Private Sub cmdCopy_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCopy.Click
     If mCurrentItem IsNot Nothing Then Clipboard.SetText(mCurrentItem.CopyText)
   End Sub
 
-  Private Sub cmdProperties_Click(sender As Object, e As EventArgs) Handles cmdProperties.Click
+  Private Sub cmdProperties_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdProperties.Click
     Using viewer As New PropertiesViewer
       viewer.ShowMe(Text, Icon, PropertiesObject)
     End Using
   End Sub
 
-  Private Sub BrowserUI_Load(sender As Object, e As EventArgs) Handles Me.Load
+  Private Sub BrowserUI_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
     splObjects.SplitterDistance = mState.Horizontal
     splMembers.SplitterDistance = splMembers.Height - splMembers.SplitterWidth - mState.Vertical
     ActiveControl = tvwObjects
     LoadTree()
   End Sub
 
-  Private Sub BrowserUI_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+  Private Sub BrowserUI_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
     mState.Maximized = (WindowState = FormWindowState.Maximized)
     mState.Bounds = If(WindowState = FormWindowState.Normal, Bounds, RestoreBounds)
     mState.Horizontal = splObjects.SplitterDistance

@@ -5,7 +5,6 @@ Imports TelreTro.QVB.SampleDLL
 
 Public Class BrowserTests
   Private Shared Function Member(objectType As Type, name As String, predicate As Func(Of MemberItem, Boolean)) As MemberItem
-    Dim manager As New BrowserManager
     Dim item As New ObjectItem(objectType, False)
     Return item.GetMembersForList(SharedFunctions.VisibilityType.Neutral, SharedFunctions.AccessModifierType.IsPublic).Values.First(Function(m) m.Name = name AndAlso predicate(m))
   End Function

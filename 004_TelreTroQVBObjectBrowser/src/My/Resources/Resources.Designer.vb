@@ -407,6 +407,15 @@ Namespace My.Resources
         End Property
 
         '''<summary>
+        '''  Looks up a localized string similar to Legend.
+        '''</summary>
+        Friend ReadOnly Property Legend() As String
+            Get
+                Return ResourceManager.GetString("Legend", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
         '''  Looks up a localized string similar to Member Icons.
         '''</summary>
         Friend ReadOnly Property LegendMemberIcons() As String
