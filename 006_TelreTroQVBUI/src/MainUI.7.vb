@@ -623,6 +623,16 @@ Partial Friend Class MainUI
     Private Sub dgvWorkspace_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvWorkspace.SelectionChanged
         UpdateSheetProperties()
     End Sub
+    Private Sub dgvWorkspace_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgvWorkspace.MouseDown
+        ' Mono's grid deselects a large selection one cell at a time on a click; the pane is
+        ' rebuilt once, on mouse up.
+        If mUIManager IsNot Nothing Then mUIManager.Workspace.InUpdateSelection = True
+    End Sub
+    Private Sub dgvWorkspace_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles dgvWorkspace.MouseUp
+        If mUIManager Is Nothing Then Exit Sub
+        mUIManager.Workspace.InUpdateSelection = False
+        UpdateSheetProperties()
+    End Sub
     Private Sub dgvWorkspace_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvWorkspace.CellEnter
         ' CellEnter can fire before mUIManager is assigned, so the update waits until it exists.
         If mUIManager IsNot Nothing Then UpdateSheetProperties()

@@ -107,6 +107,27 @@ Public Class WorkspaceTests
              End Sub)
   End Sub
 
+  ''' <summary>After Select > Textboxes selects the whole sheet, one click on a cell answers at once, with that cell alone selected and in the pane.</summary>
+  <Fact>
+  Public Sub AClickAfterALargeSelectionSelectsOneCell()
+    InEditor(New QVBHelper().CreateCodeText(QVBCompilerType.VB),
+             Sub(ui)
+               Dim sheet As Sheet = SelectSheet(ui)
+               Dim grid As DataGridView = WorkspaceGrid(ui)
+               Click(ui, "mnuWorkspace", "mnuWorkspaceSelectCellTypes", "mnuWorkspaceSelectCellTypesTextboxes")
+               Assert.InRange(grid.SelectedCells.Count, 2000, 3000)
+               Dim bounds As Drawing.Rectangle = grid.GetCellDisplayRectangle(2, 1, False)
+               Dim args As New MouseEventArgs(MouseButtons.Left, 1, bounds.X + 5, bounds.Y + 5, 0)
+               Dim watch As Stopwatch = Stopwatch.StartNew()
+               For Each handler As String In {"OnMouseDown", "OnMouseUp"}
+                 GetType(DataGridView).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {args})
+               Next
+               Assert.InRange(watch.Elapsed.TotalSeconds, 0, 10)
+               Assert.Same(grid(2, 1), grid.SelectedCells.Cast(Of DataGridViewCell).Single)
+               Assert.Same(sheet.Cell("C2"), CType(ui.Controls.Find("ppgWorkspace", True)(0), PropertyGrid).SelectedObjects.Single)
+             End Sub)
+  End Sub
+
   ''' <summary>The drop-down list editor takes one item a line, whether lines end in CRLF or in Mono's LF.</summary>
   <Fact>
   Public Sub StringCollectionEditorSplitsLinesOfEitherEnding()
