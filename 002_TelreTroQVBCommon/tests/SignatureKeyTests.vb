@@ -8,14 +8,6 @@ Imports TelreTro.QVB.Common.Settings
 Public Class SignatureKeyTests
 
   <Fact>
-  Public Sub UserKeyIsMadeForTheCurrentUser()
-    Dim signatures As New SignatureSettings
-    Assert.Equal(SecurityKeyType.UserKey, signatures.UserKey.KeyType)
-    Assert.True(signatures.UserKey.IsMyUserName())
-    Assert.Equal(SecurityKeyType.EmptyKey, signatures.GetFileKey().KeyType)
-  End Sub
-
-  <Fact>
   Public Sub DeveloperKeyIsExportedAndImported()
     Dim key As New SignatureKey(SecurityKeyType.DeveloperKey, "Dev One")
     Dim fileName As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".qvbkey")

@@ -567,7 +567,7 @@ Friend Class MemberProperties
         If MemberItemType = MemberItemType.IsMethod Or
            MemberItemType = MemberItemType.IsProperty Or
            MemberItemType = MemberItemType.IsEvent Then
-            'implemented by is only valid for a method, property or event
+            'implemented by is only valid for a method, property or event of a class; an interface has no interface map
             For Each InterfaceType As Type In If(MemberInfo.DeclaringType.IsInterface, Type.EmptyTypes, MemberInfo.DeclaringType.GetInterfaces())
                 ' TargetMethods and InterfaceMethods are parallel arrays, so the same index
                 ' pairs the implementing method with the interface method it implements.

@@ -4,7 +4,7 @@ Imports System.Globalization
 Imports Microsoft.VisualBasic
 Imports TelreTro.QVB.Common
 Imports TelreTro.QVB.Common.CommonTypes
-Imports UIPageType = TelreTro.QVB.Common.CommonTypes.UIPageType
+Imports UIPageType = TelreTro.QVB.Common.CommonTypes.UIPageType ' In the file: the Workspace import brings a UIPageType property, so a project Import would be ambiguous.
 Imports TelreTro.QVB.Common.FileManager
 Imports TelreTro.QVB.Common.Settings
 Imports TelreTro.QVB.Common.SheetModel
@@ -1526,7 +1526,7 @@ Public Class UIManager
             dataFile = QVBManager.CurrentDataFile
         End If
 
-        ' Set the file info title if empty or untitled
+        ' Set the file info title if empty or untitled, but not from an auto-save's backup name
         If Not AutoSave AndAlso (CommonSettings.ProjectSettings.InfoTitle = "" OrElse CommonSettings.ProjectSettings.InfoTitle = My.Resources.Untitled) Then
             CommonSettings.ProjectSettings.InfoTitle = CommonFunctions.GetFileTitle(filename, True)
         End If

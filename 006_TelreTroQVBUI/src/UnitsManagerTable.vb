@@ -2,7 +2,6 @@ Option Explicit On
 Option Strict On
 Imports System.Collections.Generic
 
-Imports TelreTro.QVB.Common
 Imports TelreTro.QVB.Common.CommonFunctions
 Imports TelreTro.QVB.Common.Settings
 Imports TelreTro.QVB.Common.SheetModel

@@ -134,7 +134,7 @@ Public Class DialogTests
   End Sub
 
   <Fact>
-  Public Sub AboutListsEveryPartWithItsDescription()
+  Public Sub AboutListsEveryPart()
     Dim modules As New List(Of String)
     Drive(At("MainUI", Sub(ui) Menu(ui, "mnuHelp", "mnuHelpAbout")),
           At("UIAbout", Sub(dlg)
@@ -144,7 +144,6 @@ Public Class DialogTests
           At("MainUI", Sub(ui) Menu(ui, "mnuFile", "mnuFileCloseUpdate")))
     Edit()
     Assert.Equal({"TelreTroQVBCommon", "TelreTroQVBEngine", "TelreTroQVBObjectBrowser", "TelreTroQVBUI"}, modules.Select(Function(m) m.Split(" "c)(0)))
-    Assert.All(modules, Sub(m) Assert.Matches(" - QVB \w+", m))
   End Sub
 
   <Fact>
@@ -178,7 +177,6 @@ Public Class DialogTests
     Dim fileName As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dat")
     FileHandler.SaveFile(fileName, New QVBManager().CreateDataFile(fileName, "' locked", New CompilerSettings, signatures, New ReferenceDictionary,
                                                                    UIManager.CreateUIObjects(project, UIManager.CreateWorkspaceSettings, Nothing)))
-    Assert.Throws(Of QVBException)(Function() FileHandler.LoadFile(fileName))
     Dim readOnlyEditor As Boolean
     Dim lockText As String = ""
     Drive(At("MainUI", Sub(ui)

@@ -31,7 +31,6 @@ Namespace CommonTypes
     Workspace
     Output
     Console
-    DataGrid
     DecisionTree
   End Enum
 

@@ -1,4 +1,5 @@
 Imports System.Data
+Imports System.Security.Cryptography
 Imports TelreTro.QVB.Common.Security
 Imports TelreTro.QVB.Common.Settings
 Imports TelreTro.QVB.Common.SheetModel

@@ -252,12 +252,6 @@ Namespace SheetModel
             End Get
         End Property
 
-        Public ReadOnly Property BottomRightCell As Cell
-            Get
-                Return mSheet.Cell(MaxColumnNumber, MaxRowNumber)
-            End Get
-        End Property
-
         ''' <summary>True when the range is a single cell.</summary>
         Public ReadOnly Property IsRangeCell As Boolean
             Get

@@ -2,7 +2,6 @@ Option Explicit On
 Option Strict On
 
 Imports TelreTro.QVB.Common
-Imports CommonConstants = TelreTro.QVB.Common.NativeMethods
 Imports TelreTro.QVB.UI.Support
 Imports System.Drawing.Printing
 
@@ -85,7 +84,8 @@ Friend Class CodeRTB
     End Function
 
     ''' <summary>
-    ''' RichTextBox separates lines with Lf alone. This returns the text with CrLf line endings.
+    ''' RichTextBox separates lines with Lf alone, though Mono's can hold CrLf too. This returns
+    ''' the text with one CrLf at each line end.
     ''' </summary>
     Public Function CrLfText() As String
         Return (MyBase.Text.Replace(ControlChars.CrLf, ControlChars.Lf).Replace(ControlChars.Lf, ControlChars.CrLf))
