@@ -27,6 +27,7 @@ Public Class AssemblyInfo
   Public Property Product As String = ""
   Public Property Company As String = ""
   Public Property Copyright As String = ""
+  Public Property Trademark As String = ""
   Public Property FileVersion As String = ""
   Public Property AssemblyVersion As String = ""
   Public Property FriendlyName As String = ""
@@ -60,7 +61,7 @@ Public Class AssemblyInfo
       ElseIf attribute.ToString.Contains("AssemblyCopyrightAttribute") Then
         Copyright = Value
       ElseIf attribute.ToString.Contains("AssemblyTrademarkAttribute") Then
-        Copyright = Value
+        Trademark = Value
       ElseIf attribute.ToString.Contains("AssemblyFileVersionAttribute") Then
         FileVersion = Value
       End If
