@@ -394,7 +394,7 @@ Public NotInheritable Class CommonFunctions
                     columns(countQuotes) = newRowMarker
                     rows = rows + 1
                     column = 1
-                    If increment < Length - 1 Then
+                    If increment < Length Then
                         countQuotes = countQuotes + 1
                         ReDim Preserve columns(countQuotes)
                     End If
@@ -740,7 +740,11 @@ Public NotInheritable Class CommonFunctions
         Dim Attributes As AttributeCollection = TypeDescriptor.GetProperties(parentObject)(propertyName).Attributes
         Dim MyAttribute = CType(Attributes(GetType(DefaultValueAttribute)), DefaultValueAttribute)
 
-        Return MyAttribute.Value
+        If MyAttribute IsNot Nothing Then
+            Return MyAttribute.Value
+        End If
+
+        Return ""
 
     End Function
 
@@ -880,6 +884,9 @@ Public NotInheritable Class CommonFunctions
         ' Lines are split on CRLF only. The set removes duplicates and sorts the untrimmed lines.
         ' Each line is trimmed only when it is written out.
         lines = ArrayFromString(value, vbCrLf)
+        If lines Is Nothing Then
+            Return ""
+        End If
         sorted = New SortedSet(Of String)(lines)
         For Each line As String In sorted
             If line.Trim.Length > 0 Then
@@ -942,9 +949,9 @@ Public NotInheritable Class CommonFunctions
         Dim number As Double = 0.0
         GetLong = 0
         number = GetDouble(value)
-        ' Numbers above Long.MaxValue return 0. CLng rounds halves to the even neighbor, so "2.5"
+        ' Numbers outside the Long range return 0. CLng rounds halves to the even neighbor, so "2.5"
         ' gives 2 and "3.5" gives 4.
-        If number <= Long.MaxValue Then
+        If number < Long.MaxValue AndAlso number >= Long.MinValue Then
             GetLong = CLng(number)
         End If
     End Function
@@ -1448,14 +1455,14 @@ Public NotInheritable Class CommonFunctions
                 height = Math.Min(height, .WorkingArea.Height)
 
                 If left + width > .WorkingArea.Right Then
-                    left = .WorkingArea.Width - width
+                    left = .WorkingArea.Right - width
                 End If
                 ' After the move, left is kept at or to the right of the working area's left edge,
                 ' and top is kept likewise against its top edge.
                 left = Math.Max(left, .WorkingArea.Left)
 
                 If top + height > .WorkingArea.Bottom Then
-                    top = .WorkingArea.Height - height
+                    top = .WorkingArea.Bottom - height
                 End If
                 top = Math.Max(top, .WorkingArea.Top)
             End With
@@ -1629,7 +1636,7 @@ Public NotInheritable Class CommonFunctions
         End If
         Dim ctrl As Windows.Forms.Control = container.ActiveControl
         ' Descends through nested container controls to return the innermost active control.
-        If ctrl.HasChildren Then
+        If ctrl IsNot Nothing AndAlso ctrl.HasChildren Then
             container = TryCast(ctrl, Windows.Forms.ContainerControl)
             If (Not (container Is Nothing)) AndAlso (Not (container.ActiveControl Is Nothing)) Then
                 ctrl = ActiveControl(container)
@@ -1827,9 +1834,11 @@ Public Shared Function Shell(ByVal fileName As String, ByVal showError As Boolea
         Dim controls As New Dictionary(Of String, Control)
 
         For Each ctrl In form.Controls
-            ' Top-level controls use Add. A second top-level control with the same name, or one
-            ' whose name a nested control already took, throws ArgumentException.
-            controls.Add(ctrl.Name, ctrl)
+            ' A top-level control whose name is already in the dictionary is skipped, so the
+            ' first one found keeps the name.
+            If Not controls.ContainsKey(ctrl.Name) Then
+                controls.Add(ctrl.Name, ctrl)
+            End If
             If ctrl.HasChildren Then
                 controls = GetAllControls2(ctrl, controls)
             End If

@@ -104,6 +104,11 @@ Public Class WorkspaceTests
                grid.CurrentCell = grid(3, 0)
                Click(ui, "mnuEdit", "mnuEditPaste")
                Assert.Equal("250", sheet.Cell("D1").Text)
+               ' Text of two rows, the second one letter long, pastes as two rows.
+               Clipboard.SetText("x" & vbCrLf & "y")
+               grid.CurrentCell = grid(4, 0)
+               Click(ui, "mnuEdit", "mnuEditPaste")
+               Assert.Equal("y", sheet.Cell("E2").Text)
              End Sub)
   End Sub
 
