@@ -44,13 +44,14 @@ Namespace CommonTypes
 
     <SafetyMark(SafetyMarkType.SafeComparisonFunctions)> _
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
-      ' Only a CommandLine can be passed here; any other object makes this cast throw. Both parts
-      ' must be set on both values, because Trim is called on each of them.
+      ' Any object that is not a CommandLine is not equal. A part that is not set matches only
+      ' another part that is not set.
+      If Not TypeOf obj Is CommandLine Then Return False
       Dim ucl As CommandLine = CType(obj, CommandLine)
       ' Case and surrounding spaces are ignored. For example, " dir " and "DIR" match, while "dir"
       ' and "dirs" do not.
-      If ucl.ArgumentPart.Trim.ToUpperInvariant = ArgumentPart.Trim.ToUpperInvariant AndAlso _
-          ucl.CommandPart.Trim.ToUpperInvariant = CommandPart.Trim.ToUpperInvariant Then Return True
+      If String.Equals(Normalized(ucl.ArgumentPart), Normalized(ArgumentPart)) AndAlso _
+          String.Equals(Normalized(ucl.CommandPart), Normalized(CommandPart)) Then Return True
       Return False
     End Function
 
@@ -67,7 +68,14 @@ Namespace CommonTypes
 
     <SafetyMark(SafetyMarkType.SafeComparisonFunctions)> _
     Public Overrides Function GetHashCode() As Integer
-      Return CommandPart.GetHashCode Xor ArgumentPart.GetHashCode
+      Dim cmd As String = Normalized(CommandPart)
+      Dim arg As String = Normalized(ArgumentPart)
+      Return If(cmd Is Nothing, 0, cmd.GetHashCode) Xor If(arg Is Nothing, 0, arg.GetHashCode)
+    End Function
+
+    Private Shared Function Normalized(ByVal value As String) As String
+      If value Is Nothing Then Return Nothing
+      Return value.Trim.ToUpperInvariant
     End Function
   End Structure
 
