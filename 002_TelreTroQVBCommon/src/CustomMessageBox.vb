@@ -47,7 +47,7 @@ Friend Class CustomMessageBox
 
         End If
 
-        ' Passing icon None is what switches Setup into picture mode.
+        ' Passing an image is what switches Setup into picture mode.
         Return StartShow(title.Trim, "", CommonTypes.CustomMessageBoxIcon.None, button1.Trim, button2.Trim, button3.Trim, _
                         defaultButton, cancelButton, width, height, buttonWidth, image)
 
@@ -187,7 +187,7 @@ Friend Class CustomMessageBox
         End If
 
         'Display the desire icon.
-        If icon <> CommonTypes.CustomMessageBoxIcon.None Then
+        If image Is Nothing Then
             ' The enum member name must match an ImageList key, such as ErrorIcon or WarningIcon.
             ' Renaming either side breaks the lookup.
             picIcon.Image = imgList.Images(icon.ToString)
