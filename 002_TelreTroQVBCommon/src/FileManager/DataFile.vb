@@ -1038,7 +1038,7 @@ Public Class DataFile
   End Function
 
   Private Sub SaveCells(ByVal sheet As Sheet)
-    Static s_RecordFields As Object() = New Object(FIELDCOUNT_CELLS - 1) {}
+    Dim lastRecordFields As Object() = New Object(FIELDCOUNT_CELLS - 1) {}
     If sheet Is Nothing Then
       Return
     End If
@@ -1090,11 +1090,11 @@ Public Class DataFile
         End With
         MergeDefaults(cell.Location, fields, defaults)
         '### Save to data store if a unique value
-        If s_RecordFields Is Nothing OrElse _
-           Not ArraysEqual(s_RecordFields, fields) Then
+        If lastRecordFields Is Nothing OrElse _
+           Not ArraysEqual(lastRecordFields, fields) Then
           Me.DataStoreManager.SaveRecord(strucLocation, fields)
         End If
-        fields.CopyTo(s_RecordFields, 0)
+        fields.CopyTo(lastRecordFields, 0)
       Next
       Me.DataStoreManager.EndLoadData()
     End With
