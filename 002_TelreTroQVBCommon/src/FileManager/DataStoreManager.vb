@@ -941,13 +941,13 @@ Namespace FileManager
 
         Public Overrides Function GetHashCode() As Integer
             Return _
-                Me.AppName.GetHashCode Xor _
-                Me.AppVersion.GetHashCode Xor _
-                Me.FileFormatVersion.GetHashCode Xor _
+                If(Me.AppName, "").GetHashCode Xor _
+                If(Me.AppVersion, "").GetHashCode Xor _
+                If(Me.FileFormatVersion, "").GetHashCode Xor _
                 Me.IncludesUIObjects.GetHashCode Xor _
                 Me.IncludesWorkspace.GetHashCode Xor _
-                Me.EncryptedUserKey.GetHashCode Xor _
-                Me.EncryptedFileKey.GetHashCode Xor _
+                If(Me.EncryptedUserKey, "").GetHashCode Xor _
+                If(Me.EncryptedFileKey, "").GetHashCode Xor _
                 Me.OpenInUIOnly.GetHashCode Xor _
                 Me.Packed.GetHashCode
         End Function
