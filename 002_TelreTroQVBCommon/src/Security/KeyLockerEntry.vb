@@ -49,9 +49,9 @@ Namespace Security
 
     Private ReadOnly Property SignatureKey As SignatureKey
       Get
-        ' While EncryptedKey is empty this stays Nothing, and the members below have no key to
-        ' delegate to.
-        If Me._SignatureKey Is Nothing AndAlso Me.EncryptedKey <> "" Then Me._SignatureKey = New SignatureKey(Me.EncryptedKey)
+        ' Built from EncryptedKey on first use, as the constructor does, so the members below
+        ' always have a key to delegate to.
+        If Me._SignatureKey Is Nothing Then Me._SignatureKey = New SignatureKey(Me.EncryptedKey)
         Return Me._SignatureKey
       End Get
     End Property
