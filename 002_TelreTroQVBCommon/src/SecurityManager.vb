@@ -497,6 +497,7 @@ Friend Class SecurityManager
 
     Private Sub DoNewKey()
         Try
+            Dim PreviousKey As SignatureKey = GetActiveKey()
             If optUserKey.Checked Then
                 DoNewUserKey()
             ElseIf optDeveloperKey.Checked Then
@@ -509,7 +510,7 @@ Friend Class SecurityManager
             '
             'something to consider if OK...
             '
-            mKeysDirty = True
+            If GetActiveKey() IsNot PreviousKey Then mKeysDirty = True
         Catch ex As Exception
             ErrorBox(mAppTitle, ex, Reflection.MethodBase.GetCurrentMethod)
         Finally
