@@ -932,7 +932,9 @@ Namespace SheetModel
                 ' Assigns the field directly, so no change notification or dirty flag. A Nothing
                 ' array throws from the MemoryStream constructor.
                 msPic = New MemoryStream(value)
-                mPicture = Image.FromStream(msPic)
+                Using loaded As Image = Image.FromStream(msPic)
+                    mPicture = New Bitmap(loaded)
+                End Using
                 msPic.Close()
                 ' Clearing the variable stops Finally from closing the stream again. Finally only
                 ' closes it when FromStream threw.
@@ -1306,12 +1308,12 @@ Namespace SheetModel
             Get
                 ' A single-entry cache shared by all cells: repeated reads with an equal font skip
                 ' the TypeConverter.
-                If Font.Equals(mLastFontEntry.LastFont) Then
+                If mFont IsNot Nothing AndAlso mFont.Equals(mLastFontEntry.LastFont) Then
                     Return mLastFontEntry.LastFontString
                 Else
                     Dim converter As System.ComponentModel.TypeConverter = System.ComponentModel.TypeDescriptor.GetConverter(GetType(Drawing.Font))
                     Dim txt As String = converter.ConvertToInvariantString(mFont)
-                    mLastFontEntry.LastFont = Font
+                    mLastFontEntry.LastFont = mFont
                     mLastFontEntry.LastFontString = txt
                     Return txt
                 End If
@@ -1698,7 +1700,7 @@ Namespace SheetModel
             End If
 
             ' All other content is encoded exactly once here, the checkbox glyph included.
-            If cellText <> empty AndAlso CellType <> SheetCellType.Hyperlink AndAlso CellType <> SheetCellType.Picture Then
+            If cellText <> empty AndAlso CellType <> SheetCellType.Hyperlink AndAlso Not (CellType = SheetCellType.Picture AndAlso Me.FormattedText = "") Then
                 cellText = HttpUtility.HtmlEncode(cellText)
             End If
 
