@@ -266,7 +266,7 @@ Namespace SheetModel
             Set(ByVal value As Boolean)
                 If Me.mValidationEnabled <> value Then
                     Me.mValidationEnabled = value
-                    Me.SheetChange(SheetCommand.EnableHyperlinks)
+                    Me.SheetChange(SheetCommand.None)
                 End If
             End Set
         End Property
