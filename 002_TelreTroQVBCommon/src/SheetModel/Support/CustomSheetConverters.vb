@@ -98,7 +98,7 @@ Namespace SheetModel.Support
             If destinationType Is GetType(String) And TypeOf value Is Row Then
                 r = CType(value, Row)
                 With r
-                    Dim ret As String = "Row " & .Number & ")"
+                    Dim ret As String = "Row (" & .Number & ")"
                     Return ret
                 End With
             Else
@@ -138,7 +138,7 @@ Namespace SheetModel.Support
         End Function
 
         Public Overrides Function ConvertTo(ByVal context As ITypeDescriptorContext, ByVal culture As System.Globalization.CultureInfo, ByVal value As Object, ByVal destinationType As Type) As Object
-            If destinationType Is GetType(String) And TypeOf value Is Range Then
+            If destinationType Is GetType(String) And TypeOf value Is RangeName Then
                 Dim r As RangeName = CType(value, RangeName)
                 Dim ret As String = r.Name
                 Return ret
