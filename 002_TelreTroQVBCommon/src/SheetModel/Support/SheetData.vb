@@ -29,6 +29,8 @@ Namespace SheetModel.Support
             Return ssi
         End Function
         Public Sub SetData(data(,) As String)
+            _ColumnCount = data.GetUpperBound(0) + 1
+            _RowCount = data.GetUpperBound(1) + 1
             _Data = data
         End Sub
         Public Function GetData() As String(,)
