@@ -360,6 +360,7 @@ Namespace SheetModel
                     i += 1
                 End If
             Next
+            ReDim Preserve lines(i - 1)
 
             Return lines
 
