@@ -10,6 +10,7 @@ Public Class StringCollectionEditor
     Dim mStringCollection As Collections.ObjectModel.Collection(Of String)
 
     Public Function ShowMe(ByVal stringCollection As Collections.ObjectModel.Collection(Of String)) As Boolean
+        OKPressed = False
         mStringCollection = stringCollection ' Save it in a private object
         Setup() ' set up the form
         ' ShowDialog blocks until the form closes, so OKPressed is final when read below.
