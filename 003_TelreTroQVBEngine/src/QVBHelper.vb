@@ -795,14 +795,13 @@ Public Class QVBHelper
     Private Function ShortTypeText(ByVal Type As Type, ByVal CompilerType As QVBCompilerType) As String
         Dim LongName As String = Type.ToString
         ' Only VB output is shortened; C# text always gets the full name from Type.ToString.
-        If CompilerType = QVBCompilerType.VB Then
+        If CompilerType = QVBCompilerType.VB AndAlso HasImportedNamespaces() Then
             Dim importedNamespace As String
             ' Deepest namespaces are tried first so the longest matching prefix is removed.
             ' With System and System.Text imported, "System.Text.StringBuilder" becomes
             ' "StringBuilder". If System were removed first, "Text.StringBuilder" would be
             ' left and would no longer match System.Text. GetImportedNamespacesByDepth returns
-            ' Nothing when there are no imported namespaces, so this loop needs at least one;
-            ' DoNew supplies System.
+            ' Nothing when there are no imported namespaces, so the loop is skipped then.
             For Each importedNamespace In GetImportedNamespacesByDepth()
                 ' The trailing "." keeps "System" from matching a type in a namespace such as
                 ' "SystemX". The match ignores case, like the upper-cased keys of the
