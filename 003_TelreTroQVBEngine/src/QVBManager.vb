@@ -196,13 +196,13 @@ Public Class QVBManager
 
     Public ReadOnly Property NETPath() As String
         Get
-            Return ReferencePaths(My.Resources.NETPath).ToString
+            Return ReferencePaths(My.Resources.NETPath.ToUpperInvariant).ToString
         End Get
     End Property
 
     Public ReadOnly Property AppPath() As String
         Get
-            Return ReferencePaths(My.Resources.AppPath).ToString
+            Return ReferencePaths(My.Resources.AppPath.ToUpperInvariant).ToString
         End Get
     End Property
 
