@@ -307,9 +307,9 @@ Public NotInheritable Class AssemblyBuilder
                     startTime = Now
                     Dim results As CompilerResults = provider.CompileAssemblyFromSource(compParams, CodeToCompile)
                     stopTime = Now
-                    ' Errors also holds warnings, so a build with only warnings counts here as
-                    ' failed and objAssembly stays Nothing.
-                    If results.Errors.Count <= 0 Then
+                    ' Errors also holds warnings, so only real errors count here as a failed
+                    ' build; a build with only warnings returns its assembly.
+                    If Not results.Errors.HasErrors Then
                         .StatusText = String.Format(CultureInfo.CurrentCulture, My.Resources.BuildResultDateTimeMessage, _
                          My.Resources.BuildCompleteNotice, Now.ToString(CultureInfo.CurrentCulture), (stopTime - startTime).TotalSeconds)
                         objAssembly = results.CompiledAssembly
@@ -332,7 +332,7 @@ Public NotInheritable Class AssemblyBuilder
     Private Shared Function Run(ByRef objAssembly As Assembly, ByRef Objects As QVBObjectsDictionary, ByVal commandLine As String) As RunResult
         Dim dummyCommands As String = Command() 'this let's the compiler know that this reserved word is used somewhere or it will throw a warning
         Dim rr As New RunResult
-        Dim startTime As Date
+        Dim startTime As Date = Now
         Dim stopTime As Date
         rr.StatusText = "Runtime Errors"
         Dim domain As AppDomain = AppDomain.CurrentDomain

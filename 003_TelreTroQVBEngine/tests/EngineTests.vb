@@ -4,9 +4,11 @@ Imports TelreTro.QVB.Engine
 
 Public Class EngineTests
 
+  ''' <summary>The last case builds with a warning only, which doesn't stop the run.</summary>
   <Theory>
   <InlineData(QVBCompilerType.VB, "Host.Items.Add(commands.FirstArg)", "Host.Items.Add(commands.SecondArg)")>
   <InlineData(QVBCompilerType.CSharp, "Host.Items.Add(commands.FirstArg())", "Host.Items.Add(commands.SecondArg())")>
+  <InlineData(QVBCompilerType.CSharp, "int unused; Host.Items.Add(commands.FirstArg())", "Host.Items.Add(commands.SecondArg())")>
   Public Sub E1_ScriptChangesHostAndReadsCommands(compiler As QVBCompilerType, line1 As String, line2 As String)
     Dim host As New HostObject({line1, line2}, {line1, line2})
     Dim helper As QVBHelper = NewHelper(host)
