@@ -51,7 +51,9 @@ Friend Class MemberItem
 
         ' GetBaseDataType is given MemberInfo.DeclaringType, so MemberInfo must be set before
         ' this line runs.
-        _MemberOf = Support.SharedFunctions.GetBaseDataType(MemberInfo.DeclaringType, True)
+        If MemberInfo IsNot Nothing Then
+            _MemberOf = Support.SharedFunctions.GetBaseDataType(MemberInfo.DeclaringType, True)
+        End If
 
     End Sub
 
@@ -551,7 +553,7 @@ Friend Class MemberItem
                 If FieldInfo.FieldType.IsEnum Then
                     returnText = String.Format(Globalization.CultureInfo.CurrentCulture, My.Resources.MemberReturnTypeAsEquals, ReturnTypeText, [Enum].Format(FieldInfo.FieldType, FieldInfo.GetValue(VariantType.Null), "D"))
                 Else
-                    returnText = String.Format(Globalization.CultureInfo.CurrentCulture, My.Resources.MemberReturnTypeAsEquals, ReturnTypeText, FieldInfo.GetValue(VariantType.Null).ToString)
+                    returnText = String.Format(Globalization.CultureInfo.CurrentCulture, My.Resources.MemberReturnTypeAsEquals, ReturnTypeText, If(FieldInfo.GetValue(VariantType.Null), "Nothing").ToString)
                 End If
             Else
                 returnText = String.Format(Globalization.CultureInfo.CurrentCulture, My.Resources.MemberReturnTypeAs, ReturnTypeText)
