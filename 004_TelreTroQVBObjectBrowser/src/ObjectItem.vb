@@ -206,7 +206,7 @@ Friend Class ObjectItem
         If ap.SafetyMark = SafetyMarkType.NotSet Then ap.SafetyMark = SafetyMarkType.Neutral
         If Me.ObjectItemType = NETObjectItemType.IsDelegate Then
             Dim Method As System.Reflection.MethodInfo = GetMethodViaInvoke(Me.ObjectType)
-            _ParameterItems = GetParameterItems(Method.GetParameters())
+            If Method Is Nothing = False Then _ParameterItems = GetParameterItems(Method.GetParameters())
         End If
 
         ' AttributeProperties must already be set here, since WalkMembers passes its SafetyMark
@@ -598,11 +598,10 @@ Friend Class ObjectItem
                 ' An Overloads member on this type leaves inherited same-name members visible.
                 ' Those with an identical display name become Overloaded and the rest
                 ' OverloadedBySimilarName. Members already marked are left alone.
-                If .ProcedureModifier = MemberProperties.ProcedureModifierType.IsOverloads AndAlso
-                    mi.ShadowedType = MemberProperties.ShadowedType.IsNone Then
-                    If mi.DisplayName = .DisplayName Then
+                If .ProcedureModifier = MemberProperties.ProcedureModifierType.IsOverloads Then
+                    If mi.ShadowedType = MemberProperties.ShadowedType.IsNone AndAlso mi.DisplayName = .DisplayName Then
                         mi.SetShadowedType(MemberProperties.ShadowedType.IsOverloaded)
-                    Else
+                    ElseIf mi.ShadowedType = MemberProperties.ShadowedType.IsNone Then
                         mi.SetShadowedType(MemberProperties.ShadowedType.IsOverloadedBySimilarName)
                     End If
                 Else
