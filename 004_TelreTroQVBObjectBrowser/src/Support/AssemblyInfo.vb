@@ -76,7 +76,7 @@ Namespace Support
                 ElseIf dataItem.ToString.Contains("AssemblyCopyrightAttribute") Then
                     Copyright = text
                 ElseIf dataItem.ToString.Contains("AssemblyTrademarkAttribute") Then
-                    Copyright = text
+                    If Copyright = "" Then Copyright = text
                 ElseIf dataItem.ToString.Contains("AssemblyFileVersionAttribute") Then
                     FileVersion = text
                 End If
