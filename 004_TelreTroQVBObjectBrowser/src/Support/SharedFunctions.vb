@@ -290,7 +290,7 @@ Namespace Support
                     ' is added.
                     DataType = Left(DataType, DataType.IndexOf("`", StringComparison.OrdinalIgnoreCase))
                 End If
-                DataType &= GetGenericArguments(type.GetGenericArguments)
+                DataType &= GetGenericArguments(BaseType.GetGenericArguments)
             End If
 
             Dim depth As Integer = ArrayDepth(type)
