@@ -89,6 +89,7 @@ Public Class SampleUI
         Dim GR As System.Drawing.Graphics = Drawing.Graphics.FromImage(PictureBitmap)
         ' Blanks the shared bitmap so drawings from an earlier run disappear.
         GR.FillRectangle(System.Drawing.Brushes.Black, picPictureBox.ClientRectangle)
+        GR.Dispose()
 
         'Tabs
         tabWin.SelectedTab = tabCode
