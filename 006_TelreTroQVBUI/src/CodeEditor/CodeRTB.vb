@@ -594,7 +594,7 @@ Friend Class CodeRTB
         ScrollPoint.Y = -1
         Me.ModifyScrollPos(ScrollPoint)
 
-        If ScrollPoint.X > -1 Or ScrollPoint.Y > -1 Then Return True
+        If ScrollPoint.X <> -1 Or ScrollPoint.Y <> -1 Then Return True
 
         Return False
     End Function
