@@ -153,6 +153,7 @@ Public Class EditorJobsTests
   <Fact>
   Public Sub FormatAndCommentTheCurrentLine()
     Dim lines As New List(Of String)
+    Dim wide As String = ""
     RunInEditor("", New ProjectSettings, Sub(ui)
                                            Dim editor = Find(Of RichTextBox)(ui, "rtbEditor")
                                            editor.Select(0, 0)
@@ -162,8 +163,16 @@ Public Class EditorJobsTests
                                              Menu(ui, "mnuFormat", item).PerformClick()
                                              lines.Add(editor.Lines(0))
                                            Next
+                                           ' A letter above code 255 doesn't end the line: what follows it stays.
+                                           editor.Select(0, 0)
+                                           editor.SelectedText = "dim s = ""日"" : dim t = 1" & vbLf
+                                           editor.Select(0, 0)
+                                           Menu(ui, "mnuFormat", "mnuFormatFormatLine").PerformClick()
+                                           wide = editor.Lines(0)
                                          End Sub)
     Assert.Equal({"Dim x As Integer", "'Dim x As Integer", "Dim x As Integer"}, lines)
+    ' Mono's RTF writes the letter itself as its hex code, so only the rest of the line is compared.
+    Assert.EndsWith(""" : Dim t = 1", wide)
   End Sub
 
   ''' <summary>F4: hiding the selected last tab moves to the tab before it and still paints; showing it puts it back last; the toolbar toggles.</summary>

@@ -153,9 +153,11 @@ Namespace CodeEditor
             ' "Remark" stays a word.
             If str.ToUpperInvariant() = "rem".ToUpperInvariant() Then
                 Me.mTokenValueBuffer.Replace(Me.mTokenValueBuffer.ToString(), Me.mTokenValueBuffer.ToString().ToUpperInvariant())
-                ' The buffer now holds "REM" plus the character after it, which ReadREM then
+                ' The buffer now holds "REM" plus the character after it, if any, which ReadREM then
                 ' skips. For example, "rem hello" gives the token "REM hello".
-                strAppend = Me.mTokenValueBuffer.Append(Me.CurrentChar).ToString()
+                If Not Me.AtEndOfSource() Then
+                    strAppend = Me.mTokenValueBuffer.Append(Me.CurrentChar).ToString()
+                End If
                 Return Me.ReadREM()
             End If
 
@@ -319,11 +321,11 @@ Namespace CodeEditor
 
         Private Function PeekNextChar() As Char
             Dim iNextChar As Integer
-            ' Peek returns -1 at the end of the text. Here -1, 0 and any code above 255 all become
+            ' Peek returns -1 at the end of the text. Here -1 and 0 both become
             ' Chr(0), which AtEndOfSource reads as the end of the line.
             iNextChar = Me.mSource.Peek()
-            If iNextChar > 0 And iNextChar <= 255 Then
-                PeekNextChar = Chr(iNextChar)
+            If iNextChar > 0 Then
+                PeekNextChar = ChrW(iNextChar)
             Else
                 PeekNextChar = Chr(0)
             End If
@@ -334,9 +336,9 @@ Namespace CodeEditor
             Dim iNextChar As Integer
             iNextChar = Me.mSource.Read()
             ' Uses the same mapping as PeekNextChar. Tokenizing stops at the first character whose
-            ' code is 0 or above 255, just as it does at the real end.
-            If iNextChar > 0 And iNextChar <= 255 Then
-                Me.CurrentChar = Chr(iNextChar)
+            ' code is 0, just as it does at the real end.
+            If iNextChar > 0 Then
+                Me.CurrentChar = ChrW(iNextChar)
             Else
                 Me.CurrentChar = Chr(0)
             End If
