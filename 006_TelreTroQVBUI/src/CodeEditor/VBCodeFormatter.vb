@@ -251,7 +251,7 @@ Friend Class VBCodeFormatter : Implements IDisposable
         Else
             aftercount = 0
         End If
-        If (command <> FormatterCommandType.PasteText) Then
+        If (command <> FormatterCommandType.PasteText AndAlso selstart <= mCurrentSelectionStart) Then
             ' The saved caret moves by the change in line length, corrected by whitespaceDiff.
             ' Example: a 20-character line that becomes 17 with whitespaceDiff 0 moves it back 3.
             ' Pasting skips this because PasteText places the caret itself.
@@ -316,9 +316,11 @@ Friend Class VBCodeFormatter : Implements IDisposable
     Private Sub RemoveFromFrontOfLines(ByVal command As FormatterCommandType, ByVal StartLine As Integer, ByVal endLine As Integer, ByVal text As String, ByVal ForceFormat As Boolean)
         Dim countFromStart As Integer
         Dim i As Integer
+        Dim removedCount As Integer = mCodeRTB.TextLength
         For i = StartLine To endLine
             countFromStart = RemoveFromFrontOfLine(i, text)
         Next
+        removedCount -= mCodeRTB.TextLength
         ' Only the last line's result is kept, which is enough because it is used only when a
         ' single line is edited. Several lines are reformatted and then fully selected.
         If (StartLine <> endLine) Then
@@ -326,12 +328,11 @@ Friend Class VBCodeFormatter : Implements IDisposable
             SetLinesSelect(StartLine, endLine)
         ElseIf (countFromStart >= 0) Then
             If (mCurrentSelectionStart > countFromStart) Then
-                ' The shift is one character; both tokens passed in here, the apostrophe and the
-                ' tab, are one character long.
-                ModifyCurrentSelection(mCurrentSelectionStart - 1, mCurrentSelectionLength)
+                ' The shift is the number of characters removed from the line.
+                ModifyCurrentSelection(mCurrentSelectionStart - removedCount, mCurrentSelectionLength)
             ElseIf (mCurrentSelectionStart <= countFromStart And _
                     (mCurrentSelectionStart + mCurrentSelectionLength) > countFromStart) Then
-                ModifyCurrentSelection(mCurrentSelectionStart, mCurrentSelectionLength - text.Length)
+                ModifyCurrentSelection(mCurrentSelectionStart, mCurrentSelectionLength - removedCount)
             End If
         End If
     End Sub
@@ -531,7 +532,9 @@ Friend Class VBCodeFormatter : Implements IDisposable
                     extraLevel = 0
                 Case LineLevelType.ClassEnd
                     strItem = ""
-                    SubLevelStack.Pop()
+                    If (SubLevelStack.Count > 1) Then
+                        SubLevelStack.Pop()
+                    End If
                 Case LineLevelType.SubBegin
                     strItem = GetLineTitle(lineText, LineLevelResult.LineLevelTypeText)
                     ' A method name is added to its class path without a separator, so "R:C:M"
