@@ -773,10 +773,11 @@ Partial Friend Class MainUI
             ' currently visible is blocked.
             If mUIManager.VisibleUIPagesCount <= 1 AndAlso mUIManager.GetUIPage(UIPageType).Visible Then
                 MessageBox2(mUIManager.AppTitle, My.Resources.Resources.AtLeastOneTabMustBeVisible1)
+                Return
             Else
                 showing = mUIManager.ShowHidePage(UIPageType)
             End If
-            ' showing stays False when the hide was refused; otherwise it holds the result of
+            ' A refused hide returns above, so here showing holds the result of
             ' ShowHidePage. A False result for the page set as default run tab resets that
             ' default to None.
             If UIPageType = mUIManager.CommonSettings.ProjectSettings.DefaultRunTab AndAlso Not showing Then
