@@ -11,7 +11,7 @@ Partial Friend Class MainUI
 
     Private Sub cmbSubs_DropDownClosed(ByVal sender As Object, ByVal e As EventArgs) Handles cmbSubs.DropDownClosed
         ' The dropdown holds SubEntry items. Closing it moves the editor to the chosen sub's line.
-        SelectLine(mUIManager.Editor, DirectCast(cmbSubs.SelectedItem, Support.SubEntry).LineNumber)
+        If cmbSubs.SelectedItem IsNot Nothing Then SelectLine(mUIManager.Editor, DirectCast(cmbSubs.SelectedItem, Support.SubEntry).LineNumber)
 
     End Sub
     Private Sub mnuEditGoTo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuEditGoTo.Click
@@ -184,7 +184,7 @@ Partial Friend Class MainUI
         'Because CellEndEdit event is always fired after CellValueChange it is 
         'in this routine that we use its value and start the command if it is
         'True.
-        If mCellValueChanged AndAlso localCell.CommandEnabled = TriState.True AndAlso localCell.Sheet.CommandsEnabled AndAlso localCell.CellType = SheetCellType.CheckBox Then
+        If mCellValueChanged AndAlso localCell.ActualCommandEnabled = TriState.True AndAlso localCell.Sheet.CommandsEnabled AndAlso localCell.CellType = SheetCellType.CheckBox Then
             StartCommand(localCell)
         End If
     End Sub
