@@ -297,7 +297,9 @@ Public Class Output
     ' If the current line starts at index 20 and its text is "abc", the caret moves to 23, after
     ' the last character and before the line break.
     Position = Me.mOutputRTB.GetFirstCharIndexOfCurrentLine
-    Text = Me.mOutputRTB.Lines(Me.mOutputRTB.GetLineFromCharIndex(Position))
+    Dim AllLines() As String = Me.mOutputRTB.Lines
+    Dim LineIndex As Integer = Me.mOutputRTB.GetLineFromCharIndex(Position)
+    Text = If(LineIndex < AllLines.Length, AllLines(LineIndex), "")
     Me.MoveCursor(Position + Text.Length)
   End Sub
 
