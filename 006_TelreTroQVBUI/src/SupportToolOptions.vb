@@ -25,6 +25,7 @@ Public Class SupportToolOptions
             DisablePrinting = False
             DisableCodeFormatting = False
             DisableCompileAndRun = False
+            DisableUnitsManager = False
             DisableUIOptions = False
             DisableProjectOptions = False
             DisableWorkspaceOptions = False
