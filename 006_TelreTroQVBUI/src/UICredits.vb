@@ -139,6 +139,8 @@ Public Class UICredits
 
             '
             'create a new bitmap (this one we will not dispose of, just reuse)
+            g.Dispose()
+            mCreditsImage.Dispose()
             mCreditsImage = New Bitmap(pnlCredits.ClientSize.Width, Me.mCreditsHeight, Imaging.PixelFormat.Format32bppRgb)
             g = Graphics.FromImage(mCreditsImage)
 
@@ -213,6 +215,7 @@ Public Class UICredits
     ''' 750 and 225 stop at -525, about 17 s at 33 ms.
     ''' </summary>
     Private Sub RoleCredits()
+        Dim target As Graphics = Nothing
         Try
 
             '
@@ -227,7 +230,8 @@ Public Class UICredits
             '
             'draw bitmap
             '
-            mBuffer = mCurrentContext.Allocate(picFinal.CreateGraphics, picFinal.DisplayRectangle)
+            target = picFinal.CreateGraphics
+            mBuffer = mCurrentContext.Allocate(target, picFinal.DisplayRectangle)
 
             mBuffer.Graphics.DrawImage(mCreditsImage, 0, mCreditsTop)
             ' Drawn after the credits, so both overlays cover them at a fixed 400x225.
@@ -241,6 +245,12 @@ Public Class UICredits
 
         Catch ex As Exception
             'for now we fail silently
+        Finally
+            If mBuffer IsNot Nothing Then
+                mBuffer.Dispose()
+                mBuffer = Nothing
+            End If
+            If target IsNot Nothing Then target.Dispose()
         End Try
     End Sub
     Private Sub ShutdownForm()
