@@ -21,6 +21,10 @@ Friend Class UIFind
 
         mParent.FindReplaceLocation = Me.Location
     End Sub
+
+    Private Sub frmUIFind_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        Me.mParent = Nothing
+    End Sub
 #End Region
 #Region "mParent Events"
     ''' <summary>
