@@ -858,9 +858,7 @@ Public Class UIManager
                 CultureInfo.CurrentCulture, _
                 My.Resources.Untitled)
         Else
-            GetStatusBarFileText = String.Format( _
-                CultureInfo.CurrentCulture, _
-                dataFile.FileName)
+            GetStatusBarFileText = dataFile.FileName
         End If
 
         dataFile = Nothing
@@ -1271,6 +1269,7 @@ Public Class UIManager
 
                 ' Roll back to start
                 NewProject(True)
+                Workspace.SuspendEvents = False
                 Return False
         End Select
 
@@ -2277,7 +2276,7 @@ Public Class UIManager
         Dim GridText As String = dgvc.Value.ToString()
 
         If IsCellMatch(Finds, dgvc.Value.ToString(), FindText) Then
-            Workspace.Sheet.Cell(dgvc.ColumnIndex + 1, dgvc.RowIndex + 1).Text = Replace(GridText, FindText, ReplaceText, 1, -1, vbTextCompare)
+            Workspace.Sheet.Cell(dgvc.ColumnIndex + 1, dgvc.RowIndex + 1).Text = Replace(GridText, FindText, ReplaceText, 1, -1, If((Finds And RichTextBoxFinds.MatchCase) = RichTextBoxFinds.MatchCase, CompareMethod.Binary, CompareMethod.Text))
             Return True
         End If
 
@@ -2364,7 +2363,7 @@ Public Class UIManager
                 match = IsCellMatch(Finds, text, FindText)
 
                 If match Then
-                    Workspace.Sheet.Cell(col + 1, row + 1).Text = Replace(text, FindText, ReplaceText, 1, -1, vbTextCompare)
+                    Workspace.Sheet.Cell(col + 1, row + 1).Text = Replace(text, FindText, ReplaceText, 1, -1, If((Finds And RichTextBoxFinds.MatchCase) = RichTextBoxFinds.MatchCase, CompareMethod.Binary, CompareMethod.Text))
                     replaceCount = replaceCount + 1
                 End If
             Next
