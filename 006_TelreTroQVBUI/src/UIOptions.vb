@@ -446,13 +446,13 @@ Friend Class UIOptions
                     removeButtonEnabled = True
                 End If
             End If
-            ' Add and Common also need a selection, and Properties needs one too.
+            ' Add and Common need no selection, but Properties needs one.
             If lstReferences.SelectedItems.Count > 0 Then
                 propButtonEnabled = True
-                If Not mParent.SupportToolOptions.DisableReferenceOptions Then
-                    addButtonEnabled = True
-                    commonButtonEnabled = True
-                End If
+            End If
+            If Not mParent.SupportToolOptions.DisableReferenceOptions Then
+                addButtonEnabled = True
+                commonButtonEnabled = True
             End If
 
             lstReferences.Enabled = lvEnabled
@@ -624,7 +624,7 @@ Friend Class UIOptions
 
     ''' <summary>
     ''' The dialog gets every listed reference so it can see what is already present.
-    ''' SelectedItems(0) is read even for AddSingle, so a selection is required.
+    ''' SelectedItems(0) is read only for Edit, so only Edit requires a selection.
     ''' </summary>
     Private Sub AddEditReference(ByVal ModifyType As ModifyType)
         Dim uiRefs As New UIReferences
@@ -633,9 +633,10 @@ Friend Class UIOptions
                 Dim ref As ReferenceEntry = CType(lvi.Tag, ReferenceEntry)
                 uiRefs.CurrentReferences.Add(ref.KeyName, ref)
             Next
-            Dim rli As ListViewItem = lstReferences.SelectedItems(0)
+            Dim rli As ListViewItem = Nothing
             Dim fileName As String = ""
             If ModifyType = ModifyType.Edit Then
+                rli = lstReferences.SelectedItems(0)
                 fileName = CType(rli.Tag, ReferenceEntry).FileName
             End If
             Dim modifyRef As UIModifyReferences = New UIModifyReferences
