@@ -185,7 +185,15 @@ Public MustInherit Class UIPage
       Using NewRTB As New Controls.PrintingRTB()
         ' The grid reaches the temporary RTB as a bitmap pasted through the clipboard. The
         ' earlier clipboard contents are saved first and put back after the paste.
-        Obj = Clipboard.GetDataObject()
+        Dim Current As IDataObject = Clipboard.GetDataObject()
+        Dim Saved As New DataObject()
+        If Current IsNot Nothing Then
+          For Each Fmt As String In Current.GetFormats(False)
+            Dim Value As Object = Current.GetData(Fmt, False)
+            If Value IsNot Nothing Then Saved.SetData(Fmt, False, Value)
+          Next
+        End If
+        Obj = Saved
         Using Bmp As New Bitmap(Me.DataGridView.Width, Me.DataGridView.Height)
           NewControl = Me.DataGridView
           NewControl.DrawToBitmap(Bmp, New Rectangle(0, 0, Me.DataGridView.Width, Me.DataGridView.Height))
