@@ -1888,10 +1888,9 @@ Partial Public Class Workspace
                 ' Columns are added only on the first build. Setting ColumnCount below then trims
                 ' or extends the grid to the sheet's column count.
                 For i As Integer = 0 To Sheet.ColumnCount - 1
-                    Using c As New DataGridViewColumn2
-                        c.CellTemplate = New DataGridViewTextBoxCell2
-                        .Columns.Add(c)
-                    End Using
+                    Dim c As New DataGridViewColumn2
+                    c.CellTemplate = New DataGridViewTextBoxCell2
+                    .Columns.Add(c)
                 Next
             End If
             .ColumnCount = Sheet.ColumnCount
