@@ -118,7 +118,6 @@ Namespace CodeEditor
         ''' </summary>
         ''' <param name="currentChar">Character to validate</param>
         ''' <returns>True if character is valid letter, False otherwise</returns>
-        ''' comment: Updated: 19 Feb 2010 "_" is to support DE 4957
         Private Shared Function IsValidLetter(ByVal currentChar As Char) As Boolean
             If Char.IsLetterOrDigit(currentChar) Or currentChar = "_"c Then
                 IsValidLetter = True
@@ -146,7 +145,7 @@ Namespace CodeEditor
                 Me.StoreCurrentCharAndReadNext()
             Loop While IsValidLetter(Me.CurrentChar) Or Char.IsDigit(Me.CurrentChar)
 
-            ' DE 6290: Representing keywords case insensitively.
+            ' Keywords are matched case insensitively.
             Dim str As String = Me.mTokenValueBuffer.ToString()
             Dim strAppend As String = ""
             ' Only the whole word matches, in any case. So "rem" and "Rem" start a REM token, but
