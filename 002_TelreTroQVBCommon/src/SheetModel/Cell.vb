@@ -915,7 +915,7 @@ Namespace SheetModel
                 ' reload, and transparency is not kept.
                 mPicture.Save(msPic, Drawing.Imaging.ImageFormat.Jpeg)
 
-                Return (CType(msPic, MemoryStream)).ToArray
+                Return msPic.ToArray
             Finally
                 If Not (msPic Is Nothing) Then
                     msPic.Close()

@@ -76,8 +76,7 @@ Namespace SheetModel.Support
                 col = CType(value, Column)
                 With col
                     ' For example, Letter "C" and Number 3 give "Column C (3)".
-                    Dim ret As String = "Column " & .Letter & " (" & .Number & ")"
-                    Return ret
+                    Return "Column " & .Letter & " (" & .Number & ")"
                 End With
             Else
                 Return MyBase.ConvertTo(context, culture, value, destinationType)
@@ -98,8 +97,7 @@ Namespace SheetModel.Support
             If destinationType Is GetType(String) And TypeOf value Is Row Then
                 r = CType(value, Row)
                 With r
-                    Dim ret As String = "Row (" & .Number & ")"
-                    Return ret
+                    Return "Row (" & .Number & ")"
                 End With
             Else
                 Return MyBase.ConvertTo(context, culture, value, destinationType)
@@ -140,8 +138,7 @@ Namespace SheetModel.Support
         Public Overrides Function ConvertTo(ByVal context As ITypeDescriptorContext, ByVal culture As System.Globalization.CultureInfo, ByVal value As Object, ByVal destinationType As Type) As Object
             If destinationType Is GetType(String) And TypeOf value Is RangeName Then
                 Dim r As RangeName = CType(value, RangeName)
-                Dim ret As String = r.Name
-                Return ret
+                Return r.Name
             Else
                 Return MyBase.ConvertTo(context, culture, value, destinationType)
             End If

@@ -53,14 +53,12 @@ Namespace SheetModel.Support
 
         Public ReadOnly Property ColumnCount As Integer
             Get
-                Dim ret As Integer = _ColumnCount
-                Return ret
+                Return _ColumnCount
             End Get
         End Property
         Public ReadOnly Property RowCount As Integer
             Get
-                Dim ret As Integer = _RowCount
-                Return ret
+                Return _RowCount
             End Get
         End Property
 
