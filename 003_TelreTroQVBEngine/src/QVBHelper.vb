@@ -623,7 +623,7 @@ Public Class QVBHelper
         codePack.ImportsComment = "'Add Imports statements here.  References can be set from Options|References."
         codePack.ImportsKeyword = "Imports {0}"
         codePack.NamespaceComment = "'Namespace {0}, Class {1} and Sub {2} must be exact."
-        codePack.NamespaceKeword = "Namespace {0}"
+        codePack.NamespaceKeyword = "Namespace {0}"
         codePack.ClassKeyword = "Public Class {0}"
         ' The VB signature carries its own line break because it is appended without one. The
         ' C# version ends with the opening brace instead.
@@ -665,7 +665,7 @@ Public Class QVBHelper
         ' "{{" is the escape for a literal "{", because this string goes through
         ' String.Format. End strings such as EndSubKeyword are appended without formatting and
         ' use single braces.
-        codePack.NamespaceKeword = "namespace {0}" & vbCrLf & "{{"
+        codePack.NamespaceKeyword = "namespace {0}" & vbCrLf & "{{"
         codePack.ClassKeyword = "public class {0}" & vbCrLf & "{{"
         codePack.SubMainKeyword = vbTab & "public void {0}({1})" & vbCrLf & vbTab & "{{"
         codePack.SubMainParameters = "ref {0} objects, {1} commands"
@@ -714,7 +714,7 @@ Public Class QVBHelper
         'Add the Namespace, Class and Sub/Main
         sb.Append(vbCrLf)
         sb.Append(String.Format(CultureInfo.CurrentCulture, codePack.NamespaceComment, My.Resources.DefaultNamespaceName, My.Resources.DefaultClassName, My.Resources.DefaultSubMainName) & vbCrLf)
-        sb.Append(String.Format(CultureInfo.InvariantCulture, codePack.NamespaceKeword, My.Resources.DefaultNamespaceName) & vbCrLf & vbCrLf)
+        sb.Append(String.Format(CultureInfo.InvariantCulture, codePack.NamespaceKeyword, My.Resources.DefaultNamespaceName) & vbCrLf & vbCrLf)
         sb.Append(String.Format(CultureInfo.InvariantCulture, codePack.ClassKeyword, My.Resources.DefaultClassName) & vbCrLf)
 
         'Add the Sub
@@ -827,7 +827,7 @@ Public Class QVBHelper
         Friend ImportsComment As String
         Friend ImportsKeyword As String
         Friend NamespaceComment As String
-        Friend NamespaceKeword As String
+        Friend NamespaceKeyword As String
         Friend ClassKeyword As String
         Friend SubMainKeyword As String
         Friend SubMainParameters As String

@@ -34,7 +34,7 @@ Partial Friend Class MainUI
     Private Sub txtFind_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFind.TextChanged
         UpdateMenusAndButtons(MenuType.EditMenu)
     End Sub
-    Private Sub mnuEditQucikFind_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuEditQuickFind.Click
+    Private Sub mnuEditQuickFind_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuEditQuickFind.Click
         MenuHandler(DirectCast(sender, System.Windows.Forms.ToolStripMenuItem))
     End Sub
     Private Sub mnuFindNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditFindNext.Click

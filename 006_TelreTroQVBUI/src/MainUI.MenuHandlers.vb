@@ -374,10 +374,7 @@ Partial Friend Class MainUI
     Private Sub mnuFileSave_Click(sender As System.Object, e As System.EventArgs) Handles mnuFileSave.Click
         MenuHandler(DirectCast(sender, System.Windows.Forms.ToolStripMenuItem))
     End Sub
-    ''' <summary>
-    ''' Routing comes from the Handles clause on mnuFileSaveAs, not from the method name.
-    ''' </summary>
-    Private Sub mnuiFileSaveAs_Click(sender As System.Object, e As System.EventArgs) Handles mnuFileSaveAs.Click
+    Private Sub mnuFileSaveAs_Click(sender As System.Object, e As System.EventArgs) Handles mnuFileSaveAs.Click
         MenuHandler(DirectCast(sender, System.Windows.Forms.ToolStripMenuItem))
     End Sub
 
@@ -452,11 +449,7 @@ Partial Friend Class MainUI
     Private Sub btnFileQuickPrint_Click(sender As System.Object, e As System.EventArgs) Handles btnFileQuickPrint.Click
         MenuHandler(mnuFileQuickPrint)
     End Sub
-    ''' <summary>
-    ''' This handler is bound to mnuFilePageSetup by its Handles clause, whatever the method is
-    ''' called.
-    ''' </summary>
-    Private Sub ToolStripMenuItem2_Click(sender As System.Object, e As System.EventArgs) Handles mnuFilePageSetup.Click
+    Private Sub mnuFilePageSetup_Click(sender As System.Object, e As System.EventArgs) Handles mnuFilePageSetup.Click
         MenuHandler(DirectCast(sender, System.Windows.Forms.ToolStripMenuItem))
     End Sub
     Private Sub mnuHelpAbout_Click(sender As System.Object, e As System.EventArgs) Handles mnuHelpAbout.Click
