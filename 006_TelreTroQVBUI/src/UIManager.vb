@@ -2233,12 +2233,7 @@ Public Class UIManager
                             End If
 
                         Else
-                            Dim compm As CompareMethod = CompareMethod.Text
-                            If (Finds And RichTextBoxFinds.MatchCase) = RichTextBoxFinds.MatchCase Then
-                                compm = CompareMethod.Binary
-                            End If
-
-                            If InStr(dgv.Item(col, row).Value.ToString(), FindText, compm) > 0 Then
+                            If InStr(dgv.Item(col, row).Value.ToString(), FindText, GetCompareMethod(Finds)) > 0 Then
                                 ' Found
                                 Return dgv.Item(col, row)
                             End If
@@ -2276,7 +2271,7 @@ Public Class UIManager
         Dim GridText As String = dgvc.Value.ToString()
 
         If IsCellMatch(Finds, dgvc.Value.ToString(), FindText) Then
-            Workspace.Sheet.Cell(dgvc.ColumnIndex + 1, dgvc.RowIndex + 1).Text = Replace(GridText, FindText, ReplaceText, 1, -1, If((Finds And RichTextBoxFinds.MatchCase) = RichTextBoxFinds.MatchCase, CompareMethod.Binary, CompareMethod.Text))
+            Workspace.Sheet.Cell(dgvc.ColumnIndex + 1, dgvc.RowIndex + 1).Text = Replace(GridText, FindText, ReplaceText, 1, -1, GetCompareMethod(Finds))
             Return True
         End If
 
@@ -2363,7 +2358,7 @@ Public Class UIManager
                 match = IsCellMatch(Finds, text, FindText)
 
                 If match Then
-                    Workspace.Sheet.Cell(col + 1, row + 1).Text = Replace(text, FindText, ReplaceText, 1, -1, If((Finds And RichTextBoxFinds.MatchCase) = RichTextBoxFinds.MatchCase, CompareMethod.Binary, CompareMethod.Text))
+                    Workspace.Sheet.Cell(col + 1, row + 1).Text = Replace(text, FindText, ReplaceText, 1, -1, GetCompareMethod(Finds))
                     replaceCount = replaceCount + 1
                 End If
             Next
@@ -2387,16 +2382,17 @@ Public Class UIManager
                 Return True
             End If
         Else
-            Dim compareMethod As CompareMethod = CompareMethod.Text
-            If (Finds And RichTextBoxFinds.MatchCase) = RichTextBoxFinds.MatchCase Then
-                compareMethod = CompareMethod.Binary
-            End If
-            If InStr(cellText, FindText, compareMethod) > 0 Then
+            If InStr(cellText, FindText, GetCompareMethod(Finds)) > 0 Then
                 Return True
             End If
         End If
 
         Return False
+    End Function
+
+    ''' <summary>Match case compares exactly; otherwise case is ignored.</summary>
+    Private Shared Function GetCompareMethod(ByVal Finds As RichTextBoxFinds) As CompareMethod
+        Return If((Finds And RichTextBoxFinds.MatchCase) = RichTextBoxFinds.MatchCase, CompareMethod.Binary, CompareMethod.Text)
     End Function
 
     Friend Sub Subs()
