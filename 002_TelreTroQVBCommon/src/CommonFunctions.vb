@@ -1766,8 +1766,8 @@ Public Shared Function Shell(ByVal fileName As String, ByVal showError As Boolea
 
     ''' <summary>
     ''' Everything after the first space outside quotes becomes the argument part. Quote characters
-    ''' are removed from both parts. Example: a quoted C:\My App\x.exe followed by -a "b c" gives
-    ''' the command C:\My App\x.exe and the arguments -a b c.
+    ''' are removed from the command part and kept in the arguments. Example: a quoted C:\My App\x.exe
+    ''' followed by -a "b c" gives the command C:\My App\x.exe and the arguments -a "b c".
     ''' </summary>
     <HiddenAttribute(TriState.True)> _
      Public Shared Function SplitCommandLine(ByVal fileName As String) As CommandLine
@@ -1799,7 +1799,7 @@ Public Shared Function Shell(ByVal fileName As String, ByVal showError As Boolea
                 argument = 1
             End If
 
-            If (c <> """") Then
+            If (c <> """" OrElse argument = 1) Then
                 command(argument) = command(argument) + c
             End If
         Next

@@ -48,6 +48,14 @@ Public Class SignatureKeyTests
     Assert.True(reader.IsInLocker(trusted.Known.EncryptedFileKey))
     Assert.False(reader.IsInLocker(trusted.Unknown.EncryptedFileKey))
     Assert.False(trusted.Known.FileKeyMatch(reader))
+    ' Adding a held key again to a full locker is refused and drops no other key.
+    Dim lastKey As String = ""
+    While reader.KeyLocker.Count < KeyLockerDictionary.MaxKeys
+      lastKey = New SignatureKey(SecurityKeyType.DeveloperKey, "Key" & reader.KeyLocker.Count).EncryptedValue
+      reader.KeyLocker.AddEntry(New KeyLockerEntry(lastKey, Now))
+    End While
+    Assert.Throws(Of QVBException)(Sub() reader.KeyLocker.AddEntry(New KeyLockerEntry(lastKey, Now)))
+    Assert.True(reader.IsInLocker(trusted.Known.EncryptedFileKey))
   End Sub
 
   Private Structure FileInfoPair

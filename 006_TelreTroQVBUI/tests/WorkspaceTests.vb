@@ -42,7 +42,7 @@ Public Class WorkspaceTests
                    End Sub)
   End Sub
 
-  ''' <summary>F7: cells converted from the Workspace menu, a rule from the rules dialogs, a required cell left empty and a number out of range caught, messages cleared, a snapshot restored, a cell copied and pasted.</summary>
+  ''' <summary>F7: cells converted from the Workspace menu, a rule from the rules dialogs, a required cell left empty and a number out of range caught, messages cleared, a snapshot restored, a cell copied and pasted, a hyperlink run.</summary>
   <Fact>
   Public Sub SheetCellsConvertValidateRestoreAndPaste()
     InEditor(New QVBHelper().CreateCodeText(QVBCompilerType.VB),
@@ -109,6 +109,17 @@ Public Class WorkspaceTests
                grid.CurrentCell = grid(4, 0)
                Click(ui, "mnuEdit", "mnuEditPaste")
                Assert.Equal("y", sheet.Cell("E2").Text)
+               ' A hyperlink cell's command gets its quoted argument whole.
+               Dim linkFile As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".txt")
+               sheet.Cell("A6").Text = "/bin/sh -c ""echo a b > " & linkFile & """"
+               grid.CurrentCell = grid(0, 5)
+               Click(ui, "mnuWorkspace", "mnuWorkspaceConvertTo", "mnuWorkspaceConvertToHyperlink")
+               GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(0, 5)})
+               Dim watch As Stopwatch = Stopwatch.StartNew()
+               While (Not IO.File.Exists(linkFile) OrElse IO.File.ReadAllText(linkFile) = "") AndAlso watch.Elapsed.TotalSeconds < 10
+                 Threading.Thread.Sleep(100)
+               End While
+               Assert.Equal("a b", IO.File.ReadAllText(linkFile).Trim)
              End Sub)
   End Sub
 

@@ -54,16 +54,14 @@ Namespace Security
     ''' <remarks></remarks>
     Public Sub AddEntry(ByVal entry As KeyLockerEntry)
       If entry Is Nothing Then Throw New ArgumentNullException("entry")
-      ' Eviction happens before the duplicate check. An entry already held in a full locker still
-      ' causes the oldest entry to be dropped before the exception is thrown.
-      If Me.Count >= MaxKeys Then
-        Dim oldest As KeyLockerEntry = Me.FindOldestEntry()
-        Me.Remove(oldest.Key)
-      End If
       If Me.IsInLocker(entry) Then
         Dim msg As String = "This File Key, '{0}', is already in the Key Locker."
         msg = String.Format(CultureInfo.CurrentCulture, msg, entry.GetName())
         Throw New QVBException(msg)
+      End If
+      If Me.Count >= MaxKeys Then
+        Dim oldest As KeyLockerEntry = Me.FindOldestEntry()
+        Me.Remove(oldest.Key)
       End If
       Me.Add(entry.Key, entry)
     End Sub
